@@ -1,4 +1,4 @@
-Imports Existco.Logging
+Imports Valtatia.Logging
 
 Public Class frmNewDevices
 
