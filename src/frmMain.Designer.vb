@@ -65,13 +65,11 @@ Partial Class frmMain
         Me.mnuFileChequeViewer.Name = "mnuFileChequeViewer"
         Me.mnuFileChequeViewer.Size = New System.Drawing.Size(162, 22)
         Me.mnuFileChequeViewer.Text = "Cheque &Viewer..."
-        Me.mnuFileChequeViewer.Visible = False
         '
         'tssFileSeparator1
         '
         Me.tssFileSeparator1.Name = "tssFileSeparator1"
         Me.tssFileSeparator1.Size = New System.Drawing.Size(159, 6)
-        Me.tssFileSeparator1.Visible = False
         '
         'tsmiFileExit
         '

@@ -25,10 +25,30 @@ Public Class frmMain
     ''' <param name="sender">Sender of routed event</param>
     ''' <param name="e">Arguments</param>
     Private Sub mnuFileChequeViewer_Click(sender As System.Object, e As System.EventArgs) Handles mnuFileChequeViewer.Click
+        Dim lstEntries As New List(Of AifEntry)
+
+        ' Only pick-up files that load and pass the signature check are shown, so a tampered file
+        ' is never signed again on Accept.
+        For Each strFile As String In Directory.GetFiles(Settings.PickUpFolder, "*.xml")
+            Try
+                Dim aeEntry As AifEntry = AifEntry.LoadIntermediateString(File.ReadAllText(strFile), Path.GetFileName(strFile))
+                If aeEntry.CheckSignature Then lstEntries.Add(aeEntry)
+            Catch ex As Exception
+                Log.LogDebug("Cheque viewer skipped " & strFile & ": " & ex.Message, "mnuFileChequeViewer_Click")
+            End Try
+        Next
+
         Using frm = New frmChequeViewer
+            frm.AifEntries = lstEntries
             ' Shown modally with this form as owner, so the main form is blocked until the viewer
             ' closes. Using disposes it afterwards.
-            frm.ShowDialog(Me)
+            If frm.ShowDialog(Me) = DialogResult.OK Then
+                ' Each cheque goes back over its own file, signed again, so a repair reaches the
+                ' next generation.
+                For Each aeEntry As AifEntry In lstEntries
+                    aeEntry.SaveIntermediate(Path.Combine(Settings.PickUpFolder, aeEntry.FileSource))
+                Next
+            End If
         End Using
     End Sub
 
