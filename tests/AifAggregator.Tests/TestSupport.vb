@@ -38,6 +38,8 @@ End Class
 Friend Class TestBench
     Implements IDisposable
 
+    Private m_intCheques As Integer
+
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "aif-test-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
@@ -67,7 +69,7 @@ Friend Class TestBench
     End Function
 
     Public Function Files(ByVal strName As String) As String()
-        Return Directory.GetFiles(Folder(strName)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
+        Return Directory.GetFiles(Folder(strName)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
     End Function
 
     ''' <summary>
@@ -75,11 +77,14 @@ Friend Class TestBench
     ''' folder, the way the scanning station does.
     ''' </summary>
     Public Function AddCheque(ByVal strRecordID As String, ByVal decAmount As Decimal,
-                              Optional ByVal strAccount As String = "1234567",
+                              Optional ByVal strAccount As String = Nothing,
                               Optional ByVal blnCredit As Boolean = False,
                               Optional ByVal strAuxDom As String = "000123",
                               Optional ByVal blnRepaired As Boolean = False) As String
         Dim strFile As String = Path.Combine(Settings.PickUpFolder, strRecordID.Replace("."c, "_"c) & ".xml")
+        ' Each cheque gets its own account unless told otherwise, so none is a duplicate.
+        m_intCheques += 1
+        strAccount = If(strAccount, CStr(1000000 + m_intCheques))
         Dim aeEntry As New AifEntry With {
             .CustRecordID = strRecordID, .Amount = decAmount, .Account = strAccount, .AuxDom = strAuxDom,
             .BSB = "062000", .TransactionCode = "13", .ExAuxDom = "", .MicrRepaired = blnRepaired,
