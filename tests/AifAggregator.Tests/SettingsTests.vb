@@ -1,15 +1,6 @@
 <Collection("Machine settings")>
 Public Class SettingsTests
 
-    Private Shared ReadOnly ms_strLog As String = Path.Combine(clsSettings.SettingsFolder, "Logs", "AifAggregatorLog.log")
-
-    Private Shared Function LogSince(ByVal lngStart As Long) As String
-        Using fs As New FileStream(ms_strLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-            fs.Seek(lngStart, SeekOrigin.Begin)
-            Return New StreamReader(fs).ReadToEnd()
-        End Using
-    End Function
-
     <Fact>
     Public Sub Start_asks_for_settings_first_then_opens_the_main_window_and_logs_at_the_settings_level()
         File.Delete(clsSettings.SettingsFileLocation)
@@ -24,13 +15,13 @@ Public Class SettingsTests
 
         Using bench As New TestBench
             Settings.SaveSettings()
-            Dim lngStart As Long = If(File.Exists(ms_strLog), New FileInfo(ms_strLog).Length, 0)
+            Dim lngStart As Long = MachineLog.Length()
             Dim strTitle As String = Nothing
             WhenShown(Of frmMain)(Sub(frm) strTitle = frm.Text)
             modMain.Main()
 
             Assert.Equal("AIF Aggregator " & GetType(AifEntry).Assembly.GetName().Version.ToString(), strTitle)
-            Dim strLog As String = LogSince(lngStart)
+            Dim strLog As String = MachineLog.Since(lngStart)
             Assert.Contains("[INFO] Main: Starting main window.", strLog)
             ' frmMain_Load logs a debug line, which the Normal level leaves out.
             Assert.DoesNotContain("[DEBUG]", strLog)

@@ -194,3 +194,24 @@ Friend Module DialogHelper
         tmrPoll.Start()
     End Sub
 End Module
+
+''' <summary>
+''' The program's log file in the machine's settings folder.
+''' </summary>
+Friend Module MachineLog
+    Private ReadOnly ms_strLog As String = Path.Combine(clsSettings.SettingsFolder, "Logs", "AifAggregatorLog.log")
+
+    Friend Function Length() As Long
+        Return If(File.Exists(ms_strLog), New FileInfo(ms_strLog).Length, 0)
+    End Function
+
+    ''' <summary>
+    ''' What was written after lngStart bytes.
+    ''' </summary>
+    Friend Function Since(ByVal lngStart As Long) As String
+        Using fs As New FileStream(ms_strLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            fs.Seek(lngStart, SeekOrigin.Begin)
+            Return New StreamReader(fs).ReadToEnd()
+        End Using
+    End Function
+End Module
