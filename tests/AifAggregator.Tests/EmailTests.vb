@@ -20,8 +20,7 @@ Public Class EmailTests
     <Fact>
     Public Sub Unattended_run_mails_the_report_to_the_success_or_the_failure_address()
         Using bench As New TestBench
-            bench.AddCheque("DEV1.1", 5D)
-            bench.AddCheque("DEV1.2", 5D, blnCredit:=True)
+            bench.AddBalancedPair("DEV1.1", "DEV1.2")
             Dim scServer As New SmtpCatcher
             UseSmtp(scServer)
 
@@ -34,8 +33,7 @@ Public Class EmailTests
             Assert.EndsWith("_I.zip", bench.Files("output").Single())
             Assert.Equal({"DEV1"}, clsSettings.LoadSettings().KnownDevices.Select(Function(kd) kd.Serial))
 
-            bench.AddCheque("DEV1.3", 5D)
-            bench.AddCheque("DEV1.4", 5D, blnCredit:=True)
+            bench.AddBalancedPair("DEV1.3", "DEV1.4")
             File.WriteAllText(Path.Combine(Settings.PickUpFolder, "broken.xml"), "not xml")
             scServer = New SmtpCatcher
             UseSmtp(scServer)
@@ -53,8 +51,7 @@ Public Class EmailTests
     <Fact>
     Public Sub Command_line_chooses_unattended_or_desktop_mode()
         Using bench As New TestBench
-            bench.AddCheque("DEV1.1", 5D)
-            bench.AddCheque("DEV1.2", 5D, blnCredit:=True)
+            bench.AddBalancedPair("DEV1.1", "DEV1.2")
             Settings.SaveSettings()
 
             Assert.True(RunProgram("-AUTO", "F").WaitForExit(60000))

@@ -69,8 +69,7 @@ Public Class GenerationTests
     <Fact>
     Public Sub End_of_day_run_writes_a_final_upload()
         Using bench As New TestBench
-            bench.AddCheque("DEV1.1", 5D)
-            bench.AddCheque("DEV1.2", 5D, blnCredit:=True)
+            bench.AddBalancedPair("DEV1.1", "DEV1.2")
 
             Dim grResult As GenerateAifResult = Generate(True)
 
@@ -137,8 +136,7 @@ Public Class GenerationTests
     <Fact>
     Public Sub Bad_files_are_counted_by_kind_and_stay_in_the_pick_up_folder()
         Using bench As New TestBench
-            bench.AddCheque("DEV1.1", 5D)
-            bench.AddCheque("DEV1.2", 5D, blnCredit:=True)
+            bench.AddBalancedPair("DEV1.1", "DEV1.2")
             Dim strTampered As String = bench.AddCheque("DEV1.3", 7D)
             File.WriteAllText(strTampered, File.ReadAllText(strTampered).Replace("<Amount>7</Amount>", "<Amount>70</Amount>"))
             File.WriteAllText(Path.Combine(Settings.PickUpFolder, "broken.xml"), "not xml")
@@ -163,8 +161,7 @@ Public Class GenerationTests
             Dim ex As ApplicationException = Assert.Throws(Of ApplicationException)(Sub() Generate(False))
             Assert.Equal("No AIF files to compile.", ex.Message)
 
-            bench.AddCheque("DEV1.1", 5D)
-            bench.AddCheque("DEV1.2", 5D, blnCredit:=True)
+            bench.AddBalancedPair("DEV1.1", "DEV1.2")
             File.WriteAllText(Path.Combine(Settings.PickUpFolder, "broken.xml"), "not xml")
             Assert.Null(Generate(False, blnAcceptBadFiles:=False))
 

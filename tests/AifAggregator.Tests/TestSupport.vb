@@ -95,6 +95,14 @@ Friend Class TestBench
         Return strFile
     End Function
 
+    ''' <summary>
+    ''' A debit and a credit of the same amount, so the upload balances without a credit note.
+    ''' </summary>
+    Public Sub AddBalancedPair(ByVal strDebitID As String, ByVal strCreditID As String)
+        AddCheque(strDebitID, 5D)
+        AddCheque(strCreditID, 5D, blnCredit:=True)
+    End Sub
+
     Private Shared Function Png(ByVal cColour As Color) As Byte()
         Using bmp As New Bitmap(80, 36)
             Using g As Graphics = Graphics.FromImage(bmp)
