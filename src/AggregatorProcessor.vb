@@ -105,6 +105,8 @@ Public Class AggregatorProcessor
         ' Problem cheques must be handled before the credit note. Excluded cheques change the
         ' totals, and the note has to balance only what is left.
         ProcessProblemCheques(grResult.AifDocument)
+        ' Excluded cheques are no longer in the upload, so they are not counted as processed.
+        grResult.SuccessCount = grResult.AifDocument.Count
 
         '------------------------------------------------------------------------
         '   Compile credit note if needed
@@ -661,11 +663,12 @@ Public Class AggregatorProcessor
         '------------------------------------------------------------------------
         adDocument.SequenceNumber = AggregatorSequence.NextSequence()
 
-        ' The upload file is written before any input is archived. If archiving fails, the upload
-        ' still exists and strResult is still returned.
+        ' The upload file is written before any input is archived. If a file can't be archived,
+        ' the upload still exists, and the exception below names the file and the upload.
         strResult = adDocument.SaveFile(Settings.OutputFolder)
         Log.LogDebug("AIF upload file saved to: " & strResult, "SaveAifDocument")
 
+        Dim lstUnmoved As New List(Of String)
         Try
             Log.LogDebug("Moving processed cheques to ""Processed"" folder.", "SaveAifDocument")
             ' Each move has its own Try, so one failed move does not stop the others from being
@@ -674,16 +677,22 @@ Public Class AggregatorProcessor
                 Try
                     Log.LogDebug("    Moving file: " & lstFiles(iterIndex), "SaveAifDocument")
                     ' File.Move fails when the destination already exists or the source is gone.
-                    ' Such a file is only logged and stays in the pickup folder for the next run.
+                    ' A file that is gone was an excluded problem cheque, already archived; one
+                    ' still in the pickup folder would go into the next upload again.
                     File.Move(Path.Combine(Settings.PickUpFolder, lstFiles(iterIndex)), _
                               Path.Combine(Settings.ProcessedFolder, lstFiles(iterIndex)))
                 Catch ex As Exception
                     Log.LogDebug("        Move failed, leaving file in place: " & ex.GetType.Name & ": " & ex.Message, "SaveAifDocument")
+                    If File.Exists(Path.Combine(Settings.PickUpFolder, lstFiles(iterIndex))) Then lstUnmoved.Add(lstFiles(iterIndex))
                 End Try
             Next
         Catch ex As Exception
             ' Shhh
         End Try
+
+        If lstUnmoved.Count > 0 Then
+            Throw New IOException("The upload was saved to " & strResult & ", but these files could not be moved to the processed folder and must be moved before the next run: " & String.Join(", ", lstUnmoved))
+        End If
 
         Return strResult
     End Function

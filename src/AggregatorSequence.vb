@@ -4,7 +4,7 @@ Public Class AggregatorSequence
     Shared Function NextSequence() As Integer
         If Settings.AifSequenceSource = clsSettings.SequenceSource.ExternalStore AndAlso Not String.IsNullOrEmpty(Settings.AifSequenceExternalStore) Then
             NextSequence = GetNextSequence(Settings.AifSequenceExternalStore)
-            Settings.AifSequenceNumber = NextSequence
+            Settings.AifSequenceNumber = NextSequence + 1
             Settings.SaveSettings()
         Else
             ' Returns the current value and saves the next one at once, so it is not issued again.
@@ -17,7 +17,7 @@ Public Class AggregatorSequence
     Shared Function NextGenerate() As Integer
         If Settings.AifSequenceSource = clsSettings.SequenceSource.ExternalStore AndAlso Not String.IsNullOrEmpty(Settings.AifSequenceExternalStore) Then
             NextGenerate = GetNextGenerate(Settings.AifSequenceExternalStore)
-            Settings.CreditGenerateIndex = NextGenerate
+            Settings.CreditGenerateIndex = NextGenerate + 1
             Settings.SaveSettings()
         Else
             NextGenerate = Settings.CreditGenerateIndex

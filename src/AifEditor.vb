@@ -366,10 +366,12 @@ Public Class AifEditor
                     Next intIndex
 
                     If typMicrLine.blnAmountValid Then
-                        strPart = strPart.Substring(1, strPart.Length - 2)
+                        strPart = strPart.Trim(SYMBOL_AMOUNT)
                         If Decimal.TryParse(strPart, typMicrLine.decAmountValue) Then
                             typMicrLine.decAmountValue /= 100
                             typMicrLine.blnAmountValid = True
+                        Else
+                            typMicrLine.blnAmountValid = False
                         End If
                     End If
                 End If
@@ -481,7 +483,7 @@ Public Class AifEditor
         If intEnd >= 0 Then
             If Char.IsNumber(strTrimmedMicrLine(intEnd)) OrElse CStr(strTrimmedMicrLine(intEnd)) = " " Then
                 For intIndex = intEnd - 1 To 0 Step -1
-                    If strTrimmedMicrLine(intIndex) = SYMBOL_DOMESTIC OrElse Char.IsNumber(strTrimmedMicrLine(intIndex)) = False AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_DASH AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_ERROR Then
+                    If strTrimmedMicrLine(intIndex) = SYMBOL_DOMESTIC OrElse Char.IsNumber(strTrimmedMicrLine(intIndex)) = False AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_DASH AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_ERROR AndAlso strTrimmedMicrLine(intIndex) <> " "c Then
                         intStart = intIndex
                         Exit For
                     ElseIf intIndex = 0 Then
@@ -499,7 +501,7 @@ Public Class AifEditor
 
                         typMicrLine.blnAuxDomesticValid = strPart.Length > 0
                         For intIndex = 0 To strPart.Length - 1
-                            If strPart(intIndex) <> SYMBOL_DOMESTIC AndAlso Char.IsNumber(strPart(intIndex)) = False AndAlso strPart(intIndex) <> SYMBOL_DASH Then
+                            If strPart(intIndex) <> SYMBOL_DOMESTIC AndAlso Char.IsNumber(strPart(intIndex)) = False AndAlso strPart(intIndex) <> SYMBOL_DASH AndAlso strPart(intIndex) <> " "c Then
                                 typMicrLine.blnAuxDomesticValid = False
                                 Exit For
                             End If

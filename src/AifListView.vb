@@ -147,6 +147,7 @@ Public Class AifListView
         End Get
         Set(value As Integer)
             Me.m_intImageGap = value
+            Me.UpdateScrollRegion()
             Me.Invalidate()
         End Set
     End Property
@@ -263,7 +264,8 @@ Public Class AifListView
             m_bmpBackBuffer.Dispose()
         End If
 
-        m_bmpBackBuffer = New Bitmap(intWidth, intHeight)
+        ' A collapsed control still gets a one-pixel buffer, since a Bitmap can't be empty.
+        m_bmpBackBuffer = New Bitmap(Math.Max(intWidth, 1), Math.Max(intHeight, 1))
         m_gCanvas = Graphics.FromImage(m_bmpBackBuffer)
     End Sub
 
@@ -290,7 +292,7 @@ Public Class AifListView
     ''' </summary>
     Private Function GetItemBounds(intIndex As Integer) As System.Drawing.Rectangle
         Dim intWidth As Integer = Me.ClientSize.Width - sbScroll.Width
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
 
         Return New System.Drawing.Rectangle(0, intIndex * intHeight, intWidth, intHeight)
     End Function
@@ -301,7 +303,7 @@ Public Class AifListView
     ''' </summary>
     Private Function GetItemDrawingBounds(intIndex As Integer) As System.Drawing.Rectangle
         Dim intWidth As Integer = Me.ClientSize.Width - sbScroll.Width
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
 
         Return New System.Drawing.Rectangle(m_pPropPadding.Left, intIndex * intHeight + m_pPropPadding.Top - sbScroll.Value, intWidth - m_pPropPadding.Left - m_pPropPadding.Right, intHeight - m_pPropPadding.Top - m_pPropPadding.Bottom)
     End Function
@@ -438,16 +440,16 @@ Public Class AifListView
         MyBase.OnKeyDown(e)
 
         If (Not e.Handled And m_alvicItems.Count > 0) Then
-            Dim intItemWidth As Integer = m_pPropPadding.Left + m_pPropPadding.Right + m_sImageSize.Width + m_intImageGap
             Dim intItemHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
-            Dim intItemsPerRow As Integer = Math.Max(Int((Me.ClientRectangle.Width - sbScroll.Width) / intItemWidth), 1)
+            ' The list draws one item a row.
+            Dim intItemsPerRow As Integer = 1
             Dim intVisibleRows As Integer = Math.Max(Int((Me.ClientRectangle.Height) / intItemHeight), 1)
 
-            ' With no selection, Down, Left, Right, Home and PageUp select the first item and End
-            ' the last.
+            ' With no selection, Down, Left, Right, Home and PageUp select the first item and Up
+            ' and End the last.
             If (m_alviSelected Is Nothing) Then
                 If (e.KeyCode = Keys.Up) Then
-                    intNewSelectedIndex = Int((m_alvicItems.Count - 1) / intItemsPerRow)
+                    intNewSelectedIndex = m_alvicItems.Count - 1
                 ElseIf (e.KeyCode = Keys.Down) Then
                     intNewSelectedIndex = 0
                 ElseIf (e.KeyCode = Keys.Left) Then

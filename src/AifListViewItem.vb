@@ -165,8 +165,8 @@ Public Class AifListViewItem
         Dim fltAlphaOut As Single
         Dim fltMatrixSum As Single
 
-        For intSpreadX = 0 To 2
-            For intSpreadY = 0 To 2
+        For intSpreadX = 0 To 4
+            For intSpreadY = 0 To 4
                 fltMatrixSum += fltMatrix(intSpreadX, intSpreadY)
             Next
         Next

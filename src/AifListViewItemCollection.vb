@@ -43,6 +43,9 @@ Public Class AifListViewItemCollection
 
     Public Sub Clear() Implements System.Collections.Generic.ICollection(Of AifListViewItem).Clear
         SyncLock (m_lstItems)
+            For Each i As AifListViewItem In m_lstItems
+                i.SetParent(Nothing)
+            Next
             m_lstItems.Clear()
         End SyncLock
         RaiseEvent CollectionChanged(Me)
@@ -88,12 +91,11 @@ Public Class AifListViewItemCollection
     End Function
 
     ''' <summary>
-    ''' The lock covers only creating the enumerator. A List enumerator throws
-    ''' InvalidOperationException if the list changes during the walk.
+    ''' Walks a copy taken under the lock, so the other thread may change the list during the walk.
     ''' </summary>
     Public Function GetEnumerator() As System.Collections.Generic.IEnumerator(Of AifListViewItem) Implements System.Collections.Generic.IEnumerable(Of AifListViewItem).GetEnumerator
         SyncLock (m_lstItems)
-            Return m_lstItems.GetEnumerator
+            Return New List(Of AifListViewItem)(m_lstItems).GetEnumerator
         End SyncLock
     End Function
 
@@ -119,6 +121,7 @@ Public Class AifListViewItemCollection
         End Get
         Set(value As AifListViewItem)
             SyncLock (m_lstItems)
+                m_lstItems(index).SetParent(Nothing)
                 m_lstItems.Item(index) = value
                 m_lstItems(index).SetParent(m_alvParent)
             End SyncLock

@@ -102,7 +102,7 @@ Public Class CreditNote
                     eParams.Param(1) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 30L)
                     Using memStream As New IO.MemoryStream()
                         bmpCreditNote.Save(memStream, jgpEncoder, eParams)
-                        Return memStream.GetBuffer()
+                        Return memStream.ToArray()
                     End Using
                 End Using
             End If
@@ -240,7 +240,7 @@ Public Class CreditNote
                     eParams.Param(1) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 30L)
                     Using memStream As New IO.MemoryStream()
                         bmpCreditNote.Save(memStream, jgpEncoder, eParams)
-                        Return memStream.GetBuffer()
+                        Return memStream.ToArray()
                     End Using
                 End Using
             End If
@@ -249,7 +249,11 @@ Public Class CreditNote
     End Function
     Public Function GenerateCreditBack() As Bitmap
         ' The back takes its size from the embedded template image and is filled plain white.
-        Dim bmpCreditNote As New Bitmap(My.Resources.CreditImage.Width, My.Resources.CreditImage.Height, Imaging.PixelFormat.Format24bppRgb)
+        ' Each read of the resource loads a new bitmap, so it is read once and disposed.
+        Dim bmpCreditNote As Bitmap
+        Using bmpTemplate As Bitmap = My.Resources.CreditImage
+            bmpCreditNote = New Bitmap(bmpTemplate.Width, bmpTemplate.Height, Imaging.PixelFormat.Format24bppRgb)
+        End Using
         Using gCanvas As Graphics = System.Drawing.Graphics.FromImage(bmpCreditNote)
             'Fill the background.
             gCanvas.Clear(Color.White)
@@ -478,7 +482,11 @@ Public Class CreditNote
         End Try
         ' The embedded image is used whenever the settings copy is absent or fails to load. It is
         ' cloned at 24 bpp, and the caller owns and must dispose the result.
-        If bmpCreditNoteCoverImage Is Nothing Then bmpCreditNoteCoverImage = My.Resources.CreditImage.Clone(New Rectangle(0, 0, My.Resources.CreditImage.Width, My.Resources.CreditImage.Height), Imaging.PixelFormat.Format24bppRgb)
+        If bmpCreditNoteCoverImage Is Nothing Then
+            Using bmpTemplate As Bitmap = My.Resources.CreditImage
+                bmpCreditNoteCoverImage = bmpTemplate.Clone(New Rectangle(0, 0, bmpTemplate.Width, bmpTemplate.Height), Imaging.PixelFormat.Format24bppRgb)
+            End Using
+        End If
         Return bmpCreditNoteCoverImage
     End Function
 
@@ -527,7 +535,7 @@ Public Class CreditNote
         'We want to work right to left because spaces have no meaning in the NT1 position. 
         'We want to draw every character individually separated by a set amount of distance.
         Dim sngCharWidth As Single = pixPerInchX * CHARACTER_WIDTH_INCHES
-        Dim sngSpacing As Single = pixPerInchX * CHARACTER_WIDTH_INCHES
+        Dim sngSpacing As Single = pixPerInchX * CHARACTER_SPACING_INCHES
         Using gCanvas As Graphics = System.Drawing.Graphics.FromImage(bBitmap)
             'Set the properties
             gCanvas.CompositingQuality = CompositingQuality.HighQuality
@@ -549,8 +557,9 @@ Public Class CreditNote
                     ' This maps 9 path units of each MicrDraw glyph onto one character width. At
                     ' 200 px per inch that is 23.4 px, a factor of 2.6.
                     gCanvas.ScaleTransform(sngCharWidth / 9, sngCharWidth / 9)
-                    Dim ch As GraphicsPath = MicrDraw.CreateCharacter(strLine(i))
-                    gCanvas.FillPath(sbBrush, ch)
+                    Using ch As GraphicsPath = MicrDraw.CreateCharacter(strLine(i))
+                        gCanvas.FillPath(sbBrush, ch)
+                    End Using
                     xStartLocation -= sngSpacing
                 Next
             End Using

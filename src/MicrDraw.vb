@@ -29,23 +29,24 @@ Public Class MicrDraw
             ' the fill so the glyph is drawn on top of the background.
             g.Clear(cBackground)
             Using sb As New SolidBrush(cForeground)
-                Dim gpPath As GraphicsPath
                 ' ScaleTransform multiplies into the current matrix, so resetting first keeps
                 ' the scale from compounding with any earlier transform.
                 g.ResetTransform()
-                ' Glyph coordinates use a grid of nine units each way, so one unit becomes
-                ' intWidth/9 pixels across and intHeight/9 pixels down. For a 90x180 bitmap
+                ' Glyph outlines lie within x 1 to 8 and y 1 to 10, so the grid is nine units
+                ' across and eleven down, a unit of margin on every side: one unit becomes
+                ' intWidth/9 pixels across and intHeight/11 pixels down. For a 90x220 bitmap
                 ' the point (3, 1) lands at (30, 20). The two axes scale separately, so a
-                ' non-square bitmap stretches the glyph.
-                g.ScaleTransform(intWidth / 9.0F, intHeight / 9.0F)
+                ' bitmap of another shape stretches the glyph.
+                g.ScaleTransform(intWidth / 9.0F, intHeight / 11.0F)
                 ' For '.' or any character without a case the path is empty, so the bitmap
                 ' holds only the background colour.
-                gpPath = CreateCharacter(chrCharacter)
-                ' The path keeps the default Alternate fill mode, which turns the inner
-                ' outlines of 0, 6, 8 and 9 into holes. Those inner outlines run in the same
-                ' direction as the outer ones, so under Winding they would be filled solid.
-                ' FillPath also closes the last figure, which SetPoint never closes.
-                g.FillPath(sb, gpPath)
+                Using gpPath As GraphicsPath = CreateCharacter(chrCharacter)
+                    ' The path keeps the default Alternate fill mode, which turns the inner
+                    ' outlines of 0, 6, 8 and 9 into holes. Those inner outlines run in the same
+                    ' direction as the outer ones, so under Winding they would be filled solid.
+                    ' FillPath also closes the last figure, which SetPoint never closes.
+                    g.FillPath(sb, gpPath)
+                End Using
             End Using
             ' Makes sure all queued GDI+ drawing has been carried out on the bitmap before it
             ' is handed back.
@@ -185,7 +186,7 @@ Public Class MicrDraw
     End Class
 
 
-    ' 9x9
+    ' 9x11
     Public Shared Function CreateCharacter(chrCharacter As Char) As GraphicsPath
         ' Each outline starts with SetPoint and must end on that same point. Otherwise closing
         ' the figure adds a straight edge back to the start.

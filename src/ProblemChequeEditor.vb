@@ -394,9 +394,8 @@ Public Class ProblemChequeEditor
         iOldImage = pbFront.Image
 
         If (abytImageBytes IsNot Nothing) Then
-            Using msTemp As New IO.MemoryStream(abytImageBytes)
-                pbFront.Image = Image.FromStream(msTemp)
-            End Using
+            ' The image reads its stream as it is drawn, so the stream stays open with it.
+            pbFront.Image = Image.FromStream(New IO.MemoryStream(abytImageBytes))
         Else
             pbFront.Image = Nothing
         End If
@@ -411,9 +410,8 @@ Public Class ProblemChequeEditor
         iOldImage = pbBack.Image
 
         If (abytImageBytes IsNot Nothing) Then
-            Using msTemp As New IO.MemoryStream(abytImageBytes)
-                pbBack.Image = Image.FromStream(msTemp)
-            End Using
+            ' The image reads its stream as it is drawn, so the stream stays open with it.
+            pbBack.Image = Image.FromStream(New IO.MemoryStream(abytImageBytes))
         Else
             pbBack.Image = Nothing
         End If
@@ -582,13 +580,15 @@ Public Class ProblemChequeEditor
                     Next
 
                     If (aftReturn.blnAmountValid) Then
-                        ' Drops the first and last characters as delimiters and reads the rest as
-                        ' cents, so "$0000012345$" becomes 12345, then 123.45.
-                        strTrackedValue = strTrackedValue.Substring(1, strTrackedValue.Length - 2)
+                        ' Drops the delimiters and reads the rest as cents, so "$0000012345$"
+                        ' becomes 12345, then 123.45.
+                        strTrackedValue = strTrackedValue.Trim(SYMBOL_AMOUNT)
 
                         If (Decimal.TryParse(strTrackedValue, aftReturn.decAmountValue)) Then
                             aftReturn.decAmountValue /= 100
                             aftReturn.blnAmountValid = True
+                        Else
+                            aftReturn.blnAmountValid = False
                         End If
                     End If
                 End If
@@ -708,10 +708,10 @@ Public Class ProblemChequeEditor
         intLocalEndIdx = strBuffer.Length - 1
         If (intLocalEndIdx >= 0) Then
             If ((Char.IsNumber(strBuffer.Chars(intLocalEndIdx))) OrElse (strBuffer.Chars(intLocalEndIdx) = " ")) Then
-                ' Unlike the other stages, a space stops this scan, so the cheque number ends at
-                ' the first gap before it.
+                ' As in the other stages, a space may stand for an unread digit, so the scan runs on
+                ' to the 'U' that opens the cheque number.
                 For L = intLocalEndIdx - 1 To 0 Step -1
-                    If ((strBuffer.Chars(L) = SYMBOL_DOMESTIC) OrElse (Not (Char.IsNumber(strBuffer.Chars(L)) Or (strBuffer.Chars(L) = SYMBOL_DASH) Or (strBuffer.Chars(L) = SYMBOL_ERROR)))) Then
+                    If ((strBuffer.Chars(L) = SYMBOL_DOMESTIC) OrElse (Not (Char.IsNumber(strBuffer.Chars(L)) Or (strBuffer.Chars(L) = SYMBOL_DASH) Or (strBuffer.Chars(L) = SYMBOL_ERROR) Or (strBuffer.Chars(L) = " ")))) Then
                         intLocalCursorIdx = L
                         Exit For
                     ElseIf (L = 0) Then
@@ -730,7 +730,7 @@ Public Class ProblemChequeEditor
                         aftReturn.blnAuxDomesticValid = strTrackedValue.Length > 0
 
                         For L = 0 To strTrackedValue.Length - 1
-                            If (Not ((strTrackedValue.Chars(L) = SYMBOL_DOMESTIC) Or Char.IsNumber(strTrackedValue.Chars(L)) Or (strTrackedValue.Chars(L) = SYMBOL_DASH))) Then
+                            If (Not ((strTrackedValue.Chars(L) = SYMBOL_DOMESTIC) Or Char.IsNumber(strTrackedValue.Chars(L)) Or (strTrackedValue.Chars(L) = SYMBOL_DASH) Or (strTrackedValue.Chars(L) = " "))) Then
                                 aftReturn.blnAuxDomesticValid = False
                                 Exit For
                             End If

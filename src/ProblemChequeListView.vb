@@ -357,7 +357,8 @@ Public Class ProblemChequeListView
     Private Sub BackBufferCreate(ByVal intWidth As Integer, ByVal intHeight As Integer)
         If (m_gCanvas IsNot Nothing) Then m_gCanvas.Dispose()
         If (m_bmpBackBuffer IsNot Nothing) Then m_bmpBackBuffer.Dispose()
-        m_bmpBackBuffer = New Bitmap(intWidth, intHeight)
+        ' A collapsed control, as in a minimized form, still gets a one-pixel buffer.
+        m_bmpBackBuffer = New Bitmap(Math.Max(intWidth, 1), Math.Max(intHeight, 1))
         m_gCanvas = Graphics.FromImage(m_bmpBackBuffer)
     End Sub
 
@@ -533,7 +534,6 @@ Public Class ProblemChequeListView
 
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim intItemNewIndex As Integer = -1
-        Dim intItemWidth As Integer
         Dim intItemHeight As Integer
         Dim intItemCountHorz As Integer
         Dim intItemCountVert As Integer
@@ -541,22 +541,18 @@ Public Class ProblemChequeListView
         MyBase.OnKeyDown(e)
 
         If (Not (e.Handled) And (m_pclvicItems.Count > 0)) Then
-            intItemWidth = m_pPropPadding.Left + m_pPropPadding.Right + m_sImageSize.Width + 6
             intItemHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
 
-            ' Navigation treats items as a grid. With the default 90-pixel image, an item is 5 + 5
-            ' + 90 + 6 = 106 wide, so a 701-pixel control less a 17-pixel scrollbar gives Int(684
-            ' / 106) = 6.
-            intItemCountHorz = CInt(Math.Max(Microsoft.VisualBasic.Int(CDbl(Me.ClientRectangle.Width - sbScroll.Width) / intItemWidth), 1))
+            ' The list draws one item a row.
+            intItemCountHorz = 1
             ' Never less than 1, so Page keys always move by at least one item.
             intItemCountVert = CInt(Math.Max(Microsoft.VisualBasic.Int(CDbl(Me.ClientRectangle.Height) / intItemHeight), 1.0!))
 
             If (m_pclviSelected Is Nothing) Then
                 With e
                     If .KeyCode = Keys.Up Then
-                        ' With nothing selected, Up picks the grid row of the last item. For
-                        ' example, 20 items at 6 per row gives Int(19 / 6) = 3.
-                        intItemNewIndex = CInt(Microsoft.VisualBasic.Int(CDbl(m_pclvicItems.Count - 1) / intItemCountHorz))
+                        ' With nothing selected, Up picks the last item.
+                        intItemNewIndex = m_pclvicItems.Count - 1
                     ElseIf .KeyCode = Keys.Down Then
                         intItemNewIndex = 0
                     ElseIf .KeyCode = Keys.Left Then

@@ -146,7 +146,7 @@ Public Class TemplateFiles
     ''' Does resource exist?
     Private Shared Function DoesResourceExist(ByVal strFullResourceName As String) As Boolean
         For Each f In ResourceNames
-            If f.Equals(strFullResourceName, StringComparison.OrdinalIgnoreCase) Then
+            If f.Equals(strFullResourceName, StringComparison.Ordinal) Then
                 Return True
             End If
         Next f

@@ -99,6 +99,9 @@ Public Class clsEmail
             scClient.Send(mmMessage)
             System.Net.ServicePointManager.ServerCertificateValidationCallback = origCallback
         End SyncLock
+        ' Disposing the message closes the streams of the attached files.
+        scClient.Dispose()
+        mmMessage.Dispose()
     End Sub
 
     '''

@@ -152,7 +152,8 @@ Public Class clsSettings
 				End Using
 
 			Catch exMe As Exception
-				' I gave it my best
+				' The caller must know that the settings were not saved.
+				Throw
 			End Try
 		End Try
 	End Sub

@@ -64,7 +64,7 @@ Public Class clsXsltExtensions
 
         Dim strLink As String
         Dim strType As String
-        Select Case New System.IO.FileInfo(strFile).Extension
+        Select Case New System.IO.FileInfo(strFile).Extension.ToLowerInvariant
             Case ".bmp"
                 strType = "image/bmp"
             Case ".jpg", ".jpeg"

@@ -39,13 +39,9 @@ Public Class frmChequeViewer
     End If
 
     If ent IsNot Nothing Then
-      Using ms As New IO.MemoryStream(ent.FrontImage)
-        pbFront.Image = Image.FromStream(ms)
-      End Using
-
-      Using ms As New IO.MemoryStream(ent.BackImage)
-        pbBack.Image = Image.FromStream(ms)
-      End Using
+      ' Each image reads its stream as it is drawn, so the streams stay open with them.
+      pbFront.Image = Image.FromStream(New IO.MemoryStream(ent.FrontImage))
+      pbBack.Image = Image.FromStream(New IO.MemoryStream(ent.BackImage))
 
       aeEditor.AifEntry = e.Item.Entry
     Else

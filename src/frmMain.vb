@@ -348,6 +348,7 @@ Public Class frmMain
             Else
                 Log.LogInfo("Operator cancelled final AIF generation.", "butGenerateFinal_Click")
                 MsgBox("Operation cancelled", MsgBoxStyle.Information, "Cancelled")
+                UpdateStatus("Cancelled", 0, 1)
             End If
         Catch ex As OperationCanceledException
             ' Same cancellation handling as the intermediate run: Errored bar, status text and no

@@ -689,7 +689,7 @@ Partial Class frmSettings
         Me.nudSmtpPort.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.nudSmtpPort.Location = New System.Drawing.Point(91, 32)
-        Me.nudSmtpPort.Maximum = New Decimal(New Integer() {32768, 0, 0, 0})
+        Me.nudSmtpPort.Maximum = New Decimal(New Integer() {65535, 0, 0, 0})
         Me.nudSmtpPort.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudSmtpPort.Name = "nudSmtpPort"
         Me.nudSmtpPort.Size = New System.Drawing.Size(431, 20)

@@ -21,8 +21,8 @@ Public Class frmSettings
                 ' C:\Cheques\Processed.
                 If String.IsNullOrEmpty(Me.txtProcessedFolder.Text) Then
                     Me.txtProcessedFolder.Text = System.IO.Path.Combine(objDialog.SelectedPath, "Processed")
-                    Me.butOk.Enabled = Me.ValidateInput
                 End If
+                Me.butOk.Enabled = Me.ValidateInput
             End If
         End Using
     End Sub
@@ -67,7 +67,7 @@ Public Class frmSettings
     ''' Shared handler for the required text boxes. The OK button state is only refreshed when focus
     ''' leaves one of these boxes, not on each keystroke.
     ''' </summary>
-    Private Sub txtProcessedFolder_Validating(sender As Object, e As CancelEventArgs) Handles txtPickUpFolder.Validating, txtOutputFolder.Validating, txtAppointerMnemonic.Validating, txtBsbCollectingFI.Validating, txtAppointerName.Validating, txtAppointerBranchID.Validating, txtAppointerBranchName.Validating, txtProcessedFolder.Validating, txtCreditBSB.Validating, txtCreditAuthorizedBy.Validating, txtCreditFrom.Validating, txtCreditAccount.Validating
+    Private Sub txtProcessedFolder_Validating(sender As Object, e As CancelEventArgs) Handles txtPickUpFolder.Validating, txtOutputFolder.Validating, txtAppointerMnemonic.Validating, txtBsbCollectingFI.Validating, txtAppointerName.Validating, txtAppointerBranchID.Validating, txtAppointerBranchName.Validating, txtProcessedFolder.Validating, txtCreditBSB.Validating, txtCreditAuthorizedBy.Validating, txtCreditFrom.Validating, txtCreditAccount.Validating, txtCreditSaveFolder.Validating
         Me.butOk.Enabled = Me.ValidateInput
     End Sub
 

@@ -22,18 +22,21 @@ Public Module modMain
 
         System.Windows.Forms.Application.EnableVisualStyles()
 
-        ' Settings are written back straight after loading. Any failure here is ignored and
-        ' startup carries on.
+        ' Settings are written back straight after loading. A failure here is logged once the
+        ' log is open, and startup carries on.
+        Dim exSettings As Exception = Nothing
         Try
             Settings = clsSettings.LoadSettings()
             Settings.SaveSettings()
         Catch ex As Exception
+            exSettings = ex
         End Try
 
         ' The logging level and folder come from Settings, so nothing earlier than this line
         ' is logged.
         m_flFileLogging = New FileLogListener(Settings.LoggingLevel, System.IO.Path.Combine(clsSettings.SettingsFolder, "Logs"), "AifAggregatorLog")
         Log.AddListener(m_flFileLogging)
+        If exSettings IsNot Nothing Then Log.LogError("Settings could not be saved.", exSettings, "Main")
 
         Log.LogInfo("Aggregator starting up.", "Main")
         Log.LogInfo("Version: " & My.Application.Info.Version.ToString, "Main")
