@@ -465,8 +465,9 @@ Public Class ProblemChequeListView
 
     Private Sub UpdateScrollRegion()
         ' The scroll value is a pixel offset. A WinForms scrollbar only reaches Maximum -
-        ' LargeChange + 1 by user interaction, so LargeChange is set to the page height.
-        sbScroll.LargeChange = Me.ClientRectangle.Height
+        ' LargeChange + 1 by user interaction, so LargeChange is set to the page height, which
+        ' the border makes negative when the control has no room.
+        sbScroll.LargeChange = Math.Max(Me.ClientRectangle.Height, 0)
         ' This step uses the font height, not the fixed 6 in the row height, so one arrow click
         ' need not equal one row.
         sbScroll.SmallChange = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4

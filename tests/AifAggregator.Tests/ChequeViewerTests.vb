@@ -59,6 +59,42 @@ Public Class ChequeViewerTests
             Assert.Equal("062001", aeEntry.BSB)
             Assert.Equal("U000456 U062-001T   1234567U 13", aeEntry.MicrLine)
             Assert.False(ed.ErrorState)
+
+            ' An amount without its opening symbol keeps its first digit; an empty one is unread
+            ' and leaves the amount as it was.
+            ed.txtMicr.Text = "U000456 U062-001T 1234567U 12345$"
+            Assert.Equal(123.45D, aeEntry.Amount)
+            ed.txtMicr.Text = "U000456 U062-001T 1234567U 13 $$"
+            Assert.Equal(123.45D, aeEntry.Amount)
+
+            ' A space in the cheque number stands for an unread digit.
+            ed.txtMicr.Text = "U00 456 U062-001T 1234567U 13"
+            Assert.Equal({"00456", ""}, {aeEntry.AuxDom, aeEntry.ExAuxDom})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Cheque_list_moves_by_row_and_clicks_the_row_it_draws()
+        Using lv As New AifListView With {.Size = New Size(700, 200), .ImageGap = 20}
+            For intIndex As Integer = 0 To 9
+                lv.Items.Add(New AifListViewItem(New AifEntry With {.CustRecordID = "DEV1." & intIndex}))
+            Next
+
+            lv.SelectedItem = lv.Items(0)
+            Raise(lv, "OnKeyDown", New KeyEventArgs(Keys.Down))
+            Assert.Same(lv.Items(1), lv.SelectedItem)
+
+            ' Row 5 is scrolled into view at the 75-pixel pitch, so the bottom of the view is row 5.
+            lv.SelectedItem = lv.Items(5)
+            Raise(lv, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 190, 0))
+            Assert.Same(lv.Items(5), lv.SelectedItem)
+
+            ' The thumbnail thread may change the list while the window walks it.
+            For Each alvi As AifListViewItem In lv.Items
+                If lv.Items.Count = 10 Then lv.Items.Add(New AifListViewItem(New AifEntry))
+            Next
+
+            lv.Size = Size.Empty
         End Using
     End Sub
 End Class

@@ -63,6 +63,14 @@ Public Class GenerationTests
             Assert.Empty(bench.Files("pickup"))
             Assert.Equal({"DEV1_1.xml", "DEV1_2.xml", "DEV2_1.xml"}, bench.Files("processed"))
             Assert.Equal(1, Settings.AifSequenceNumber)
+
+            ' A file that can't be archived would go into the next upload again, so the run says so.
+            bench.AddBalancedPair("DEV1.3", "DEV1.4")
+            File.WriteAllText(Path.Combine(Settings.ProcessedFolder, "DEV1_4.xml"), "")
+            Dim ex As IOException = Assert.Throws(Of IOException)(Sub() Generate(False))
+            Assert.Contains("DEV1_4.xml", ex.Message)
+            Assert.Equal(2, bench.Files("output").Length)
+            Assert.Equal({"DEV1_4.xml"}, bench.Files("pickup"))
         End Using
     End Sub
 
@@ -100,6 +108,21 @@ Public Class GenerationTests
             Assert.EndsWith("/0000012575/", aeCredit.MicrLine)
             Assert.Equal({"2", "12575", "1", "12575"}, Trailer(ReadUpload(grResult.AifFilePath)))
             Assert.Equal("One hundred and twenty five dollars and seventy five cents", New CreditNote().GetTextStringForValue(125.75D))
+            ' Each image file ends with the JPEG end marker, with nothing after it.
+            For Each strSide As String In {"FRONT", "BACK"}
+                Dim abytImage As Byte() = File.ReadAllBytes(Path.Combine(bench.Folder("credit"), "AifAgg.4_" & strSide & ".jpg"))
+                Assert.Equal(New Byte() {&HFF, &HD9}, abytImage.Skip(abytImage.Length - 2))
+            Next
+            ' At 200 pixels an inch the MICR characters stand 0.125 inch (25 pixels) apart, from
+            ' x 1537.5 leftwards. The 11th from the right, a 0 of "/0000012575/", has its left
+            ' stroke 1.5 of 9 glyph units (3.9 pixels) in, at x 1291, in the glyph's middle row.
+            Using bmpFront As Bitmap = New CreditNote With {.Amount = 125.75D, .BSB = "032001", .Account = "99887766"}.GenerateCreditFront()
+                Assert.True(bmpFront.GetPixel(1291, 643).R < 128)
+            End Using
+            ' A MicrDraw glyph keeps its bottom stroke inside the bitmap.
+            Using bmpZero As Bitmap = MicrDraw.GetCharacterBitmap("0"c, 90, 90, Color.White, Color.Black)
+                Assert.True(bmpZero.GetPixel(45, 78).R < 128)
+            End Using
         End Using
 
         Using bench As New TestBench
@@ -130,6 +153,10 @@ Public Class GenerationTests
             ' A local number above the store wins.
             Settings.AifSequenceNumber = 20
             Assert.Equal(20, AggregatorSequence.NextSequence())
+            ' Back on the local counters, no number is handed out twice.
+            Settings.AifSequenceSource = clsSettings.SequenceSource.Settings
+            Assert.Equal(21, AggregatorSequence.NextSequence())
+            Assert.Equal(1, AggregatorSequence.NextGenerate())
         End Using
     End Sub
 

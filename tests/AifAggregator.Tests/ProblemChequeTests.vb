@@ -44,6 +44,15 @@ Public Class ProblemChequeTests
             Assert.Throws(Of OperationCanceledException)(Sub() Generate(Sub(e) e.Accept = False))
             Assert.Single(bench.Files("output"))
             Assert.Equal({"DEV1_5.xml"}, bench.Files("pickup"))
+
+            ' With every cheque discarded nothing is uploaded.
+            grResult = Generate(Sub(e)
+                                    e.ProblemEntries.ForEach(Sub(pc) pc.Resolution = ProblemChequeResolution.Exclude)
+                                    e.Accept = True
+                                End Sub)
+            Assert.Equal(0, grResult.SuccessCount)
+            Assert.Single(bench.Files("output"))
+            Assert.Contains("DEV1_5.xml", bench.Files("processed"))
         End Using
     End Sub
 
@@ -63,6 +72,11 @@ Public Class ProblemChequeTests
             Assert.False(frm.butAccept.Enabled)
 
             frm.pclvCheques.SelectedItem = frm.pclvCheques.Items(2)
+            ' Up and Down move one row in the one-column list.
+            Raise(frm.pclvCheques, "OnKeyDown", New KeyEventArgs(Keys.Up))
+            Assert.Same(frm.pclvCheques.Items(1), frm.pclvCheques.SelectedItem)
+            Raise(frm.pclvCheques, "OnKeyDown", New KeyEventArgs(Keys.Down))
+            Assert.Same(frm.pclvCheques.Items(2), frm.pclvCheques.SelectedItem)
             Assert.False(frm.rbResolutionInclude.Enabled)
             Assert.True(frm.rbResolutionExclude.Enabled)
             frm.rbResolutionExclude.Checked = True
@@ -71,6 +85,10 @@ Public Class ProblemChequeTests
 
             pcDuplicate.Resolution = ProblemChequeResolution.Include
             Assert.True(frm.butAccept.Enabled)
+
+            ' A minimized window leaves the list no room, which it must survive.
+            frm.pclvCheques.Dock = DockStyle.None
+            frm.pclvCheques.Size = Size.Empty
         End Using
     End Sub
 

@@ -25,6 +25,20 @@ Public Class SettingsTests
             Assert.Contains("[INFO] Main: Starting main window.", strLog)
             ' frmMain_Load logs a debug line, which the Normal level leaves out.
             Assert.DoesNotContain("[DEBUG]", strLog)
+
+            ' Settings that can't be saved at the start are logged, and the program still opens.
+            File.Delete(clsSettings.SettingsFileLocationBackup)
+            Directory.CreateDirectory(clsSettings.SettingsFileLocationBackup)
+            Try
+                lngStart = MachineLog.Length()
+                strTitle = Nothing
+                WhenShown(Of frmMain)(Sub(frm) strTitle = frm.Text)
+                modMain.Main()
+            Finally
+                Directory.Delete(clsSettings.SettingsFileLocationBackup)
+            End Try
+            Assert.NotNull(strTitle)
+            Assert.Contains("Settings could not be saved.", MachineLog.Since(lngStart))
         End Using
     End Sub
 
@@ -43,13 +57,21 @@ Public Class SettingsTests
                                           frm.txtSmtpPass.Text = "s3cret"
                                           frm.ValidateChildren()
                                           ablnOk.Add(frm.butOk.Enabled)
+                                          ' The credit save folder is checked when it loses focus.
+                                          frm.cbCreditEnable.Checked = True
+                                          frm.txtCreditSaveFolder.Text = ""
+                                          frm.ValidateChildren()
+                                          ablnOk.Add(frm.butOk.Enabled)
+                                          frm.txtCreditSaveFolder.Text = bench.Folder("credit")
+                                          Raise(frm.txtCreditSaveFolder, "OnValidating", New System.ComponentModel.CancelEventArgs())
+                                          ablnOk.Add(frm.butOk.Enabled)
                                           frm.butOk.PerformClick()
                                       End Sub)
             Using frm As New frmSettings
                 Assert.Equal(DialogResult.OK, frm.ShowDialog())
             End Using
 
-            Assert.Equal({False, False, True}, ablnOk)
+            Assert.Equal({False, False, True, False, True}, ablnOk)
             Assert.True(File.Exists(clsSettings.SettingsFileLocationBackup))
             Dim strStored As String = XDocument.Load(clsSettings.SettingsFileLocation).Root.Element("SMTPPass").Value
             Assert.False(String.IsNullOrEmpty(strStored))
@@ -57,6 +79,15 @@ Public Class SettingsTests
             Dim csLoaded As clsSettings = clsSettings.LoadSettings()
             Assert.Equal("s3cret", csLoaded.SMTPPass)
             Assert.Equal(bench.Folder("pickup"), csLoaded.PickUpFolder)
+
+            ' A save that fails is reported, not lost.
+            File.Delete(clsSettings.SettingsFileLocationBackup)
+            Directory.CreateDirectory(clsSettings.SettingsFileLocationBackup)
+            Try
+                Assert.ThrowsAny(Of Exception)(Sub() Settings.SaveSettings())
+            Finally
+                Directory.Delete(clsSettings.SettingsFileLocationBackup)
+            End Try
         End Using
     End Sub
 

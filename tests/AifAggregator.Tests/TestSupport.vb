@@ -201,6 +201,14 @@ Friend Module DialogHelper
             End Sub
         tmrPoll.Start()
     End Sub
+
+    ''' <summary>
+    ''' Calls a control's protected On... method, as Windows does for a key, a click or a focus
+    ''' change.
+    ''' </summary>
+    Friend Sub Raise(ByVal ctl As Control, ByVal strMethod As String, ByVal eaArgs As EventArgs)
+        ctl.GetType().GetMethod(strMethod, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctl, {eaArgs})
+    End Sub
 End Module
 
 ''' <summary>
