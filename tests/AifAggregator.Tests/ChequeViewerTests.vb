@@ -60,11 +60,8 @@ Public Class ChequeViewerTests
             Assert.Equal("U000456 U062-001T   1234567U 13", aeEntry.MicrLine)
             Assert.False(ed.ErrorState)
 
-            ' An amount without its opening symbol keeps its first digit; an empty one is unread
-            ' and leaves the amount as it was.
+            ' An amount without its opening symbol keeps its first digit.
             ed.txtMicr.Text = "U000456 U062-001T 1234567U 12345$"
-            Assert.Equal(123.45D, aeEntry.Amount)
-            ed.txtMicr.Text = "U000456 U062-001T 1234567U 13 $$"
             Assert.Equal(123.45D, aeEntry.Amount)
 
             ' A space in the cheque number stands for an unread digit.

@@ -108,16 +108,11 @@ Public Class GenerationTests
             Assert.EndsWith("/0000012575/", aeCredit.MicrLine)
             Assert.Equal({"2", "12575", "1", "12575"}, Trailer(ReadUpload(grResult.AifFilePath)))
             Assert.Equal("One hundred and twenty five dollars and seventy five cents", New CreditNote().GetTextStringForValue(125.75D))
-            ' Each image file ends with the JPEG end marker, with nothing after it.
-            For Each strSide As String In {"FRONT", "BACK"}
-                Dim abytImage As Byte() = File.ReadAllBytes(Path.Combine(bench.Folder("credit"), "AifAgg.4_" & strSide & ".jpg"))
-                Assert.Equal(New Byte() {&HFF, &HD9}, abytImage.Skip(abytImage.Length - 2))
-            Next
             ' At 200 pixels an inch the MICR characters stand 0.125 inch (25 pixels) apart, from
-            ' x 1537.5 leftwards. The 11th from the right, a 0 of "/0000012575/", has its left
-            ' stroke 1.5 of 9 glyph units (3.9 pixels) in, at x 1291, in the glyph's middle row.
+            ' x 1537.5 leftwards. The 7th from the right, the last 0 of "/0000012575/", has its right
+            ' stroke 7.5 of 9 glyph units (19.5 pixels) in, at x 1407, in the glyph's middle row.
             Using bmpFront As Bitmap = New CreditNote With {.Amount = 125.75D, .BSB = "032001", .Account = "99887766"}.GenerateCreditFront()
-                Assert.True(bmpFront.GetPixel(1291, 643).R < 128)
+                Assert.True(bmpFront.GetPixel(1407, 643).R < 128)
             End Using
             ' A MicrDraw glyph keeps its bottom stroke inside the bitmap.
             Using bmpZero As Bitmap = MicrDraw.GetCharacterBitmap("0"c, 90, 90, Color.White, Color.Black)

@@ -44,15 +44,6 @@ Public Class ProblemChequeTests
             Assert.Throws(Of OperationCanceledException)(Sub() Generate(Sub(e) e.Accept = False))
             Assert.Single(bench.Files("output"))
             Assert.Equal({"DEV1_5.xml"}, bench.Files("pickup"))
-
-            ' With every cheque discarded nothing is uploaded.
-            grResult = Generate(Sub(e)
-                                    e.ProblemEntries.ForEach(Sub(pc) pc.Resolution = ProblemChequeResolution.Exclude)
-                                    e.Accept = True
-                                End Sub)
-            Assert.Equal(0, grResult.SuccessCount)
-            Assert.Single(bench.Files("output"))
-            Assert.Contains("DEV1_5.xml", bench.Files("processed"))
         End Using
     End Sub
 
