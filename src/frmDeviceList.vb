@@ -29,7 +29,11 @@ Public Class frmDeviceList
             Next
 
             ' Settings are saved once for all removals.
-            modMain.Settings.SaveSettings()
+            Try
+                modMain.Settings.SaveSettings()
+            Catch ex As Exception
+                MsgBox("The settings could not be saved: " & ex.Message, MsgBoxStyle.Critical, "Error")
+            End Try
 
             For Each itm As ListViewItem In remove
                 lvRegisteredDevices.Items.Remove(itm)

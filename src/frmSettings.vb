@@ -48,10 +48,16 @@ Public Class frmSettings
     End Sub
 
     ''' <summary>
-    ''' Saving happens before DialogResult is set. Setting DialogResult closes the modal dialog.
+    ''' Saving happens before DialogResult is set. Setting DialogResult closes the modal dialog, so
+    ''' a failed save leaves it open.
     ''' </summary>
     Private Sub butOk_Click(sender As Object, e As EventArgs) Handles butOk.Click
-        Call SaveSettings()
+        Try
+            Call SaveSettings()
+        Catch ex As Exception
+            MsgBox("The settings could not be saved: " & ex.Message, MsgBoxStyle.Critical, "Error")
+            Return
+        End Try
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
