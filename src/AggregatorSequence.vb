@@ -36,14 +36,14 @@ Public Class AggregatorSequence
             Try
                 ' FileShare.None locks the shared file, so another workstation opening it gets an
                 ' IOException and retries below until this one closes it.
-                Using Str As New System.IO.FileStream(System.IO.Path.Combine(strFilePath, "sequence.dat"), System.IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                Using fsSequence As New System.IO.FileStream(System.IO.Path.Combine(strFilePath, "sequence.dat"), System.IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
                     ' A new or short file has no counters yet, so both are seeded from the local
                     ' settings.
-                    If Str.Length < 8 Then
+                    If fsSequence.Length < 8 Then
                         intRet = Settings.AifSequenceNumber
                         intGen = Settings.CreditGenerateIndex
                     Else
-                        Str.Read(abytBuffer, 0, 8)
+                        fsSequence.Read(abytBuffer, 0, 8)
                         intRet = BitConverter.ToInt32(abytBuffer, 0)
                         intGen = BitConverter.ToInt32(abytBuffer, 4)
                     End If
@@ -54,11 +54,11 @@ Public Class AggregatorSequence
 
                     ' The read moved the position, so both counters are overwritten in place:
                     ' sequence in bytes 0-3, generate index in bytes 4-7.
-                    Str.Seek(0, IO.SeekOrigin.Begin)
-                    Str.Write(BitConverter.GetBytes(intRet + 1), 0, 4)
+                    fsSequence.Seek(0, IO.SeekOrigin.Begin)
+                    fsSequence.Write(BitConverter.GetBytes(intRet + 1), 0, 4)
                     ' The other counter is written back unchanged so the 8-byte layout stays
                     ' complete.
-                    Str.Write(BitConverter.GetBytes(intGen), 0, 4)
+                    fsSequence.Write(BitConverter.GetBytes(intGen), 0, 4)
                 End Using
             Catch ex As IO.IOException
                 System.Threading.Thread.Sleep(50)
@@ -82,21 +82,21 @@ Public Class AggregatorSequence
 
         Do
             Try
-                Using Str As New System.IO.FileStream(System.IO.Path.Combine(strFilePath, "sequence.dat"), System.IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
-                    If Str.Length < 8 Then
+                Using fsSequence As New System.IO.FileStream(System.IO.Path.Combine(strFilePath, "sequence.dat"), System.IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                    If fsSequence.Length < 8 Then
                         intRet = Settings.AifSequenceNumber
                         intGen = Settings.CreditGenerateIndex
                     Else
-                        Str.Read(abytBuffer, 0, 8)
+                        fsSequence.Read(abytBuffer, 0, 8)
                         intRet = BitConverter.ToInt32(abytBuffer, 0)
                         intGen = BitConverter.ToInt32(abytBuffer, 4)
                     End If
 
                     If intGen < Settings.CreditGenerateIndex Then intGen = Settings.CreditGenerateIndex
 
-                    Str.Seek(0, IO.SeekOrigin.Begin)
-                    Str.Write(BitConverter.GetBytes(intRet), 0, 4)
-                    Str.Write(BitConverter.GetBytes(intGen + 1), 0, 4)
+                    fsSequence.Seek(0, IO.SeekOrigin.Begin)
+                    fsSequence.Write(BitConverter.GetBytes(intRet), 0, 4)
+                    fsSequence.Write(BitConverter.GetBytes(intGen + 1), 0, 4)
                 End Using
             Catch ex As IO.IOException
                 System.Threading.Thread.Sleep(50)

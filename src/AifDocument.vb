@@ -221,8 +221,8 @@ Public Class AifDocument
         Dim sb As New StringBuilder()
 
         Dim abytHash() As Byte
-        Using Sha512Csp As New System.Security.Cryptography.SHA512Managed()
-            abytHash = Sha512Csp.ComputeHash(abytInput)
+        Using sha512Managed As New System.Security.Cryptography.SHA512Managed()
+            abytHash = sha512Managed.ComputeHash(abytInput)
         End Using
 
         For intCounter As Integer = 0 To abytHash.Length - 1

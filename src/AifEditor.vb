@@ -286,45 +286,45 @@ Public Class AifEditor
     End Sub
 
     Private Function CompileMicrLine() As String
-        Dim strMicrLine As New StringBuilder
+        Dim sbMicrLine As New StringBuilder
 
         ' Extra Auxilliary Domestic
         If String.IsNullOrWhiteSpace(txtExAuxDom.Text) = False Then
-            strMicrLine.Append((New String(SYMBOL_DOMESTIC, 1) & txtExAuxDom.Text).PadLeft(14))
+            sbMicrLine.Append((New String(SYMBOL_DOMESTIC, 1) & txtExAuxDom.Text).PadLeft(14))
         Else
-            strMicrLine.Append(Space(14))
+            sbMicrLine.Append(Space(14))
         End If
 
         ' Auxilliary Domestic
         If String.IsNullOrWhiteSpace(txtAuxDom.Text) = False Then
-            strMicrLine.Append((New String(SYMBOL_DOMESTIC, 1) & txtAuxDom.Text).PadLeft(7))
+            sbMicrLine.Append((New String(SYMBOL_DOMESTIC, 1) & txtAuxDom.Text).PadLeft(7))
         Else
-            strMicrLine.Append(Space(7))
+            sbMicrLine.Append(Space(7))
         End If
 
         ' BSB
         Dim strBsb As String = txtBsb.Text.Replace("-", "").Replace(" ", "")
         If strBsb.Length > 3 Then
-            strMicrLine.Append(String.Concat(New String(SYMBOL_DOMESTIC, 1) & strBsb.Substring(0, 3), New String(SYMBOL_DASH, 1), strBsb.Substring(3), New String(SYMBOL_BSB, 1)).PadLeft(10))
+            sbMicrLine.Append(String.Concat(New String(SYMBOL_DOMESTIC, 1) & strBsb.Substring(0, 3), New String(SYMBOL_DASH, 1), strBsb.Substring(3), New String(SYMBOL_BSB, 1)).PadLeft(10))
         Else
-            strMicrLine.Append(String.Concat(New String(SYMBOL_DOMESTIC, 1) & strBsb, New String(SYMBOL_BSB, 1)).PadLeft(10))
+            sbMicrLine.Append(String.Concat(New String(SYMBOL_DOMESTIC, 1) & strBsb, New String(SYMBOL_BSB, 1)).PadLeft(10))
         End If
 
-        strMicrLine.Append(Space(1))
+        sbMicrLine.Append(Space(1))
 
         ' Account.
-        strMicrLine.Append((txtAccount.Text & New String(SYMBOL_DOMESTIC, 1)).PadLeft(10))
+        sbMicrLine.Append((txtAccount.Text & New String(SYMBOL_DOMESTIC, 1)).PadLeft(10))
 
-        strMicrLine.Append(Space(1))
+        sbMicrLine.Append(Space(1))
 
         ' Transaction Code.
         If String.IsNullOrWhiteSpace(txtTranCode.Text) = False Then
-            strMicrLine.Append(txtTranCode.Text.PadRight(3))
+            sbMicrLine.Append(txtTranCode.Text.PadRight(3))
         Else
-            strMicrLine.Append(Space(3))
+            sbMicrLine.Append(Space(3))
         End If
 
-        Return strMicrLine.ToString.Trim
+        Return sbMicrLine.ToString.Trim
     End Function
 
     Private Function DecodeMicrLine(ByVal strMicrLine As String) As MicrLine

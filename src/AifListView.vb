@@ -7,7 +7,7 @@ Imports System.ComponentModel
 <DefaultEvent("ItemSelected")>
 Public Class AifListView
 
-    Private m_pPropPadding As Padding = New Padding(5)
+    Private m_padItemPadding As Padding = New Padding(5)
     Private m_sImageSize As Size = New Size(90, 45)
     Private m_intImageGap As Integer = 6
     Private WithEvents m_alvicItems As AifListViewItemCollection = New AifListViewItemCollection(Me)
@@ -110,7 +110,7 @@ Public Class AifListView
                             item.GenerateThumbnail(m_sImageSize)
                         End While
                     End If
-                Catch ets As Threading.ThreadAbortException
+                Catch exThreadAbort As Threading.ThreadAbortException
                     ' An abort from Dispose ends the thread here; any other exception is swallowed
                     ' and the outer loop goes back to waiting.
                     Return
@@ -118,7 +118,7 @@ Public Class AifListView
 
                 End Try
             End While
-        Catch ets As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Return
         Catch ex As Exception
 
@@ -131,10 +131,10 @@ Public Class AifListView
     <DefaultValue(GetType(System.Windows.Forms.Padding), "5, 5, 5, 5")>
     Public Property ItemPadding As Padding
         Get
-            Return Me.m_pPropPadding
+            Return Me.m_padItemPadding
         End Get
         Set(value As Padding)
-            Me.m_pPropPadding = value
+            Me.m_padItemPadding = value
             Me.UpdateScrollRegion()
             Me.Invalidate()
         End Set
@@ -218,7 +218,7 @@ Public Class AifListView
     ''' <summary>
     ''' New items have no queue entry, but waking the worker lets its fallback scan find them.
     ''' </summary>
-    Private Sub m_slvicItems_CollectionChanged(sender As Object) Handles m_alvicItems.CollectionChanged
+    Private Sub m_alvicItems_CollectionChanged(sender As Object) Handles m_alvicItems.CollectionChanged
         UpdateScrollRegion()
         m_areThumbnailWaiting.Set()
         Me.Invalidate()
@@ -292,7 +292,7 @@ Public Class AifListView
     ''' </summary>
     Private Function GetItemBounds(intIndex As Integer) As System.Drawing.Rectangle
         Dim intWidth As Integer = Me.ClientSize.Width - sbScroll.Width
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
+        Dim intHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + m_intImageGap
 
         Return New System.Drawing.Rectangle(0, intIndex * intHeight, intWidth, intHeight)
     End Function
@@ -303,9 +303,9 @@ Public Class AifListView
     ''' </summary>
     Private Function GetItemDrawingBounds(intIndex As Integer) As System.Drawing.Rectangle
         Dim intWidth As Integer = Me.ClientSize.Width - sbScroll.Width
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
+        Dim intHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + m_intImageGap
 
-        Return New System.Drawing.Rectangle(m_pPropPadding.Left, intIndex * intHeight + m_pPropPadding.Top - sbScroll.Value, intWidth - m_pPropPadding.Left - m_pPropPadding.Right, intHeight - m_pPropPadding.Top - m_pPropPadding.Bottom)
+        Return New System.Drawing.Rectangle(m_padItemPadding.Left, intIndex * intHeight + m_padItemPadding.Top - sbScroll.Value, intWidth - m_padItemPadding.Left - m_padItemPadding.Right, intHeight - m_padItemPadding.Top - m_padItemPadding.Bottom)
     End Function
 
     ''' <summary>
@@ -315,13 +315,13 @@ Public Class AifListView
         If (m_alvicItems.Count = 0) Then
             Return 0
         Else
-            Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
+            Dim intHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + m_intImageGap
             Return ((m_alvicItems.Count - 1) * intHeight) + intHeight
         End If
     End Function
 
     Private Function GetItemFromHitPoint(intXPos As Integer, intYPos As Integer) As AifListViewItem
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
+        Dim intHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + m_intImageGap
         ' Converts the client Y to content Y and floors by the row pitch: Y 50 at scroll value 100
         ' gives 150 / 61, row 2.
         Dim intItemIndex As Integer = Int((intYPos + sbScroll.Value) / intHeight)
@@ -335,7 +335,7 @@ Public Class AifListView
     End Function
 
     Private Function GetFirstVisibleIndex() As Integer
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
+        Dim intHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + m_intImageGap
 
         ' Capped at Count, so for an empty list a loop from here to GetLastVisibleIndex runs zero
         ' times.
@@ -348,7 +348,7 @@ Public Class AifListView
     End Function
 
     Private Function GetLastVisibleIndex() As Integer
-        Dim intHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + m_intImageGap
+        Dim intHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + m_intImageGap
         ' Includes a partly shown bottom row. Capped at Count - 1, giving -1 when empty. Example:
         ' scroll 100 and height 411 give 511 / 61, row 8.
         Dim intIndex As Integer = Int((sbScroll.Value + Me.ClientRectangle.Height) / intHeight)
@@ -370,7 +370,7 @@ Public Class AifListView
     ''' </summary>
     Private Sub UpdateScrollRegion()
         sbScroll.LargeChange = Me.ClientRectangle.Height
-        sbScroll.SmallChange = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
+        sbScroll.SmallChange = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
         sbScroll.Maximum = Math.Max(ContentHeight(), 0)
         sbScroll.Enabled = (sbScroll.Maximum > 0)
         ' Pulls Value back when the content shrinks. The second test skips this when everything
@@ -440,7 +440,7 @@ Public Class AifListView
         MyBase.OnKeyDown(e)
 
         If (Not e.Handled And m_alvicItems.Count > 0) Then
-            Dim intItemHeight As Integer = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
+            Dim intItemHeight As Integer = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
             ' The list draws one item a row.
             Dim intItemsPerRow As Integer = 1
             Dim intVisibleRows As Integer = Math.Max(Int((Me.ClientRectangle.Height) / intItemHeight), 1)
@@ -555,19 +555,19 @@ Public Class AifListView
     Public Class AifListViewItemSelectedEventArgs
         Inherits EventArgs
 
-        Private m_slviItem As AifListViewItem
+        Private m_alviItem As AifListViewItem
 
         Public ReadOnly Property Item As AifListViewItem
             Get
-                Return m_slviItem
+                Return m_alviItem
             End Get
         End Property
 
         ''' <summary>
         ''' Only the control's assembly and derived classes can create these args.
         ''' </summary>
-        Protected Friend Sub New(slviItem As AifListViewItem)
-            m_slviItem = slviItem
+        Protected Friend Sub New(alviItem As AifListViewItem)
+            m_alviItem = alviItem
         End Sub
     End Class
 End Class

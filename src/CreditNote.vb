@@ -87,21 +87,21 @@ Public Class CreditNote
 
 #Region "Credit Front"
     Public Function GenerateCreditFrontBytes() As Byte()
-        Dim jgpEncoder As System.Drawing.Imaging.ImageCodecInfo = Nothing
+        Dim jpgEncoder As System.Drawing.Imaging.ImageCodecInfo = Nothing
         Using bmpCreditNote As Bitmap = GenerateCreditFront()
             For Each ice In System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
                 If ice.FormatID = System.Drawing.Imaging.ImageFormat.Jpeg.Guid Then
-                    jgpEncoder = ice
+                    jpgEncoder = ice
                 End If
             Next
-            If jgpEncoder IsNot Nothing Then
+            If jpgEncoder IsNot Nothing Then
                 Using eParams As New System.Drawing.Imaging.EncoderParameters(2)
                     ' These settings are an 8-bit colour depth and JPEG quality 30, and they are
                     ' shared with the back image.
                     eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.ColorDepth, 8L)
                     eParams.Param(1) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 30L)
                     Using memStream As New IO.MemoryStream()
-                        bmpCreditNote.Save(memStream, jgpEncoder, eParams)
+                        bmpCreditNote.Save(memStream, jpgEncoder, eParams)
                         Return memStream.ToArray()
                     End Using
                 End Using
@@ -227,19 +227,19 @@ Public Class CreditNote
 
 #Region "Credit Back"
     Public Function GenerateCreditBackBytes() As Byte()
-        Dim jgpEncoder As System.Drawing.Imaging.ImageCodecInfo = Nothing
+        Dim jpgEncoder As System.Drawing.Imaging.ImageCodecInfo = Nothing
         Using bmpCreditNote As Bitmap = GenerateCreditBack()
             For Each ice In System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
                 If ice.FormatID = System.Drawing.Imaging.ImageFormat.Jpeg.Guid Then
-                    jgpEncoder = ice
+                    jpgEncoder = ice
                 End If
             Next
-            If jgpEncoder IsNot Nothing Then
+            If jpgEncoder IsNot Nothing Then
                 Using eParams As New System.Drawing.Imaging.EncoderParameters(2)
                     eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.ColorDepth, 8L)
                     eParams.Param(1) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 30L)
                     Using memStream As New IO.MemoryStream()
-                        bmpCreditNote.Save(memStream, jgpEncoder, eParams)
+                        bmpCreditNote.Save(memStream, jpgEncoder, eParams)
                         Return memStream.ToArray()
                     End Using
                 End Using
@@ -317,10 +317,10 @@ Public Class CreditNote
         Dim strChunks As List(Of String) = New List(Of String)
         ' Input is expected in 0 to 999. Zero produces no chunks and returns an empty string,
         ' which the caller relies on to skip a group.
-        Dim HundredsTens As Integer = CInt(Math.Floor((decValue Mod 1000) / 100))
+        Dim Hundreds As Integer = CInt(Math.Floor((decValue Mod 1000) / 100))
         Dim Tens As Integer = CInt(Math.Floor((decValue Mod 100) / 10))
         Dim Ones As Integer = CInt(Math.Floor(decValue Mod 10))
-        If HundredsTens > 0 Then strChunks.Add(GetTextStringForOnes(HundredsTens) & " hundred")
+        If Hundreds > 0 Then strChunks.Add(GetTextStringForOnes(Hundreds) & " hundred")
         Select Case Tens
             Case 0
                 'Ones are treated as normal.
@@ -573,39 +573,39 @@ Public Class CreditNote
         'CHEQUE NO         TRANSIT AUXDOM ON-US DOM ACCOUNT
 
         'Now obviously there's no nice formatting functionality for cheque numbers in this format so we'll let our string function handle it.
-        Dim strcompositeMICRLine As StringBuilder = New StringBuilder
+        Dim sbCompositeMicrLine As StringBuilder = New StringBuilder
 
         ' The MICR fields use the raw property values, so hyphens and spaces survive here, unlike
         ' the stripped copies drawn in the body. With every field fitting its padding the line is
         ' 14+7+10+1+10+1+3+12 = 58 characters.
         If ExAuxDom IsNot Nothing AndAlso ExAuxDom.Length > 0 Then
-            strcompositeMICRLine.Append(("U" & ExAuxDom).PadLeft(14)) 'Right Align
+            sbCompositeMicrLine.Append(("U" & ExAuxDom).PadLeft(14)) 'Right Align
         Else
-            strcompositeMICRLine.Append(Space(14)) '14 Spaces
+            sbCompositeMicrLine.Append(Space(14)) '14 Spaces
         End If
         If AuxDom IsNot Nothing AndAlso AuxDom.Length > 0 Then
-            strcompositeMICRLine.Append(("U" & AuxDom.ToString).PadLeft(7))
+            sbCompositeMicrLine.Append(("U" & AuxDom.ToString).PadLeft(7))
         Else
-            strcompositeMICRLine.Append(Space(7))
+            sbCompositeMicrLine.Append(Space(7))
         End If
         ' The BSB is framed by the U and T symbols and right aligned in ten characters, so
         ' "123456" gives "  U123456T".
-        strcompositeMICRLine.Append(("U" & BSB & "T").PadLeft(10))
-        strcompositeMICRLine.Append(Space(1))
+        sbCompositeMicrLine.Append(("U" & BSB & "T").PadLeft(10))
+        sbCompositeMicrLine.Append(Space(1))
         ' Account is required here. It is dereferenced without a null check, whereas BSB left as
         ' Nothing just gives "UT".
-        strcompositeMICRLine.Append((Account.ToString & "U").PadLeft(10))
-        strcompositeMICRLine.Append(Space(1))
+        sbCompositeMicrLine.Append((Account.ToString & "U").PadLeft(10))
+        sbCompositeMicrLine.Append(Space(1))
         If TranCode IsNot Nothing AndAlso TranCode.Length > 0 Then
-            strcompositeMICRLine.Append(TranCode.ToString.PadRight(3))
+            sbCompositeMicrLine.Append(TranCode.ToString.PadRight(3))
         Else
-            strcompositeMICRLine.Append(Space(3))
+            sbCompositeMicrLine.Append(Space(3))
         End If
         ' The amount is written in cents, truncated and padded to ten digits. 123.45 becomes
         ' "/0000012345/" and 12.345 becomes "/0000001234/".
-        strcompositeMICRLine.Append("/" & CLng(Int(Amount * 100)).ToString("D10") & "/")
+        sbCompositeMicrLine.Append("/" & CLng(Int(Amount * 100)).ToString("D10") & "/")
 
-        Return strcompositeMICRLine.ToString()
+        Return sbCompositeMicrLine.ToString()
     End Function
 #End Region
 

@@ -51,15 +51,15 @@ Friend Class Encryption
             Dim abytEncrypted() As Byte = Convert.FromBase64String(strData)
 
             ' create service provider
-            Dim tdcspEncrypt As New TripleDESCryptoServiceProvider()
+            Dim tdcspDecrypt As New TripleDESCryptoServiceProvider()
 
             ' set key and initialization vector
-            tdcspEncrypt.Key = ms_abytKey
-            tdcspEncrypt.IV = ms_abytIV
+            tdcspDecrypt.Key = ms_abytKey
+            tdcspDecrypt.IV = ms_abytIV
 
             ' decrypt and return
             Dim abytData() As Byte
-            Using tdcspKey As TripleDESCryptoServiceProvider = tdcspEncrypt
+            Using tdcspKey As TripleDESCryptoServiceProvider = tdcspDecrypt
                 Using ictrDecryptor As ICryptoTransform = tdcspKey.CreateDecryptor(tdcspKey.Key, tdcspKey.IV)
                     Using msDecrypt As MemoryStream = New MemoryStream
                         Using cstDecrypt As CryptoStream = New System.Security.Cryptography.CryptoStream(msDecrypt, ictrDecryptor, System.Security.Cryptography.CryptoStreamMode.Write)

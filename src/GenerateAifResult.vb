@@ -158,45 +158,45 @@ Public Class GenerateAifResult
 
 
     Public Function GetGenerationErrors() As List(Of String)
-        Dim lstEnableErrorStrings As New List(Of String)
+        Dim lstErrorStrings As New List(Of String)
 
         If FailCountOpenFile > 1 Then
-            lstEnableErrorStrings.Add(FailCountOpenFile & " files could not be opened.")
+            lstErrorStrings.Add(FailCountOpenFile & " files could not be opened.")
         ElseIf FailCountOpenFile > 0 Then
-            lstEnableErrorStrings.Add(FailCountOpenFile & " file could not be opened.")
+            lstErrorStrings.Add(FailCountOpenFile & " file could not be opened.")
         End If
 
         If FailCountLoadFile > 1 Then
-            lstEnableErrorStrings.Add(FailCountLoadFile & " files could not be parsed.")
+            lstErrorStrings.Add(FailCountLoadFile & " files could not be parsed.")
         ElseIf FailCountLoadFile > 0 Then
-            lstEnableErrorStrings.Add(FailCountLoadFile & " file could not be parsed.")
+            lstErrorStrings.Add(FailCountLoadFile & " file could not be parsed.")
         End If
 
         If FailCountSignature > 1 Then
-            lstEnableErrorStrings.Add(FailCountSignature & " files had missing or invalid hashes.")
+            lstErrorStrings.Add(FailCountSignature & " files had missing or invalid hashes.")
         ElseIf FailCountSignature > 0 Then
-            lstEnableErrorStrings.Add(FailCountSignature & " file had missing or invalid hashes.")
+            lstErrorStrings.Add(FailCountSignature & " file had missing or invalid hashes.")
         End If
 
         If FailCountRecordNumber > 1 Then
-            lstEnableErrorStrings.Add(FailCountRecordNumber & " files had invalid device serial or squence.")
+            lstErrorStrings.Add(FailCountRecordNumber & " files had invalid device serial or squence.")
         ElseIf FailCountRecordNumber > 0 Then
-            lstEnableErrorStrings.Add(FailCountRecordNumber & " file had invalid device serial or squence.")
+            lstErrorStrings.Add(FailCountRecordNumber & " file had invalid device serial or squence.")
         End If
 
         If FailCountSerialNumber > 1 Then
-            lstEnableErrorStrings.Add(FailCountSerialNumber & " files had untrusted device serial numbers.")
+            lstErrorStrings.Add(FailCountSerialNumber & " files had untrusted device serial numbers.")
         ElseIf FailCountSerialNumber > 0 Then
-            lstEnableErrorStrings.Add(FailCountSerialNumber & " file had untrusted device serial number.")
+            lstErrorStrings.Add(FailCountSerialNumber & " file had untrusted device serial number.")
         End If
 
         If FailCountGeneral > 1 Then
-            lstEnableErrorStrings.Add(FailCountGeneral & " files failed due to unknown error.")
+            lstErrorStrings.Add(FailCountGeneral & " files failed due to unknown error.")
         ElseIf FailCountGeneral > 0 Then
-            lstEnableErrorStrings.Add(FailCountGeneral & " file failed due to unknown error.")
+            lstErrorStrings.Add(FailCountGeneral & " file failed due to unknown error.")
         End If
 
         ' return results ...
-        Return lstEnableErrorStrings
+        Return lstErrorStrings
     End Function
 End Class

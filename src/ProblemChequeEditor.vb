@@ -132,7 +132,7 @@ Public Class ProblemChequeEditor
     ''' <summary>
     ''' Clears the flag on exit whatever its earlier value was.
     ''' </summary>
-    Private Sub m_aeEntry_PropertyChanged(sender As Object, e As PropertyChangedEventArgs) Handles m_pcProblemCheque.PropertyChanged
+    Private Sub m_pcProblemCheque_PropertyChanged(sender As Object, e As PropertyChangedEventArgs) Handles m_pcProblemCheque.PropertyChanged
         m_blnIgnoreChanges = True
 
         ' Property names not listed here are ignored.
@@ -271,51 +271,51 @@ Public Class ProblemChequeEditor
             m_blnIgnoreChanges = True
 
             Try
-                Dim odlMicrLine As MicrLine = DecodeMicrLine(txtMicr.Text)
+                Dim typMicrLine As MicrLine = DecodeMicrLine(txtMicr.Text)
 
-                If (odlMicrLine.blnExtraAuxDomesticValid) Then
-                    m_pcProblemCheque.Cheque.ExAuxDom = odlMicrLine.strExtraAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
-                    txtExAuxDom.Text = odlMicrLine.strExtraAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                If (typMicrLine.blnExtraAuxDomesticValid) Then
+                    m_pcProblemCheque.Cheque.ExAuxDom = typMicrLine.strExtraAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                    txtExAuxDom.Text = typMicrLine.strExtraAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
                 Else
                     m_pcProblemCheque.Cheque.ExAuxDom = String.Empty
                     txtExAuxDom.Text = String.Empty
                 End If
 
-                If (odlMicrLine.blnAuxDomesticValid) Then
-                    m_pcProblemCheque.Cheque.AuxDom = odlMicrLine.strAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
-                    txtAuxDom.Text = odlMicrLine.strAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                If (typMicrLine.blnAuxDomesticValid) Then
+                    m_pcProblemCheque.Cheque.AuxDom = typMicrLine.strAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                    txtAuxDom.Text = typMicrLine.strAuxDomesticValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
                 Else
                     m_pcProblemCheque.Cheque.AuxDom = String.Empty
                     txtAuxDom.Text = String.Empty
                 End If
 
-                If (odlMicrLine.blnBsbValid) Then
-                    m_pcProblemCheque.Cheque.BSB = odlMicrLine.strBsbValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
-                    txtBsb.Text = odlMicrLine.strBsbValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                If (typMicrLine.blnBsbValid) Then
+                    m_pcProblemCheque.Cheque.BSB = typMicrLine.strBsbValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                    txtBsb.Text = typMicrLine.strBsbValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
                 Else
                     m_pcProblemCheque.Cheque.BSB = String.Empty
                     txtBsb.Text = String.Empty
                 End If
 
-                If (odlMicrLine.blnAccountValid) Then
-                    m_pcProblemCheque.Cheque.Account = odlMicrLine.strAccountValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
-                    txtAccount.Text = odlMicrLine.strAccountValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                If (typMicrLine.blnAccountValid) Then
+                    m_pcProblemCheque.Cheque.Account = typMicrLine.strAccountValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                    txtAccount.Text = typMicrLine.strAccountValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
                 Else
                     m_pcProblemCheque.Cheque.Account = String.Empty
                     txtAccount.Text = String.Empty
                 End If
 
-                If (odlMicrLine.blnTranValid) Then
-                    m_pcProblemCheque.Cheque.TransactionCode = odlMicrLine.strTranValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
-                    txtTranCode.Text = odlMicrLine.strTranValue
+                If (typMicrLine.blnTranValid) Then
+                    m_pcProblemCheque.Cheque.TransactionCode = typMicrLine.strTranValue.Replace(SYMBOL_DASH, String.Empty).Replace(" ", String.Empty)
+                    txtTranCode.Text = typMicrLine.strTranValue
                 Else
                     m_pcProblemCheque.Cheque.TransactionCode = String.Empty
                     txtTranCode.Text = String.Empty
                 End If
 
-                If (odlMicrLine.blnAmountValid) Then
-                    m_pcProblemCheque.Cheque.Amount = odlMicrLine.decAmountValue
-                    txtAmount.Text = odlMicrLine.decAmountValue.ToString
+                If (typMicrLine.blnAmountValid) Then
+                    m_pcProblemCheque.Cheque.Amount = typMicrLine.decAmountValue
+                    txtAmount.Text = typMicrLine.decAmountValue.ToString
                 End If
             Catch ex As Exception
                 ' On any decode error every field except the amount is cleared.
@@ -536,7 +536,7 @@ Public Class ProblemChequeEditor
     ''' "12345678", "062-000", "000123" and no extra field.
     ''' </summary>
     Private Function DecodeMicrLine(strMicrLine As String) As MicrLine
-        Dim aftReturn As New MicrLine()
+        Dim typMicrLine As New MicrLine()
         Dim strBuffer As String = strMicrLine.Trim
         Dim strTrackedValue As String
 
@@ -568,27 +568,27 @@ Public Class ProblemChequeEditor
                     strTrackedValue = strBuffer.Substring(intLocalCursorIdx, intLocalEndIdx - intLocalCursorIdx + 1).Trim
                     strBuffer = strBuffer.Substring(0, intLocalCursorIdx)
 
-                    aftReturn.blnAmountValid = strTrackedValue.Length > 0
+                    typMicrLine.blnAmountValid = strTrackedValue.Length > 0
 
                     ' Only the inner characters are checked; a '?' or a space between the
                     ' delimiters marks the amount invalid.
                     For L = 1 To strTrackedValue.Length - 2
                         If (Not Char.IsNumber(strTrackedValue.Chars(L))) Then
-                            aftReturn.blnAmountValid = False
+                            typMicrLine.blnAmountValid = False
                             Exit For
                         End If
                     Next
 
-                    If (aftReturn.blnAmountValid) Then
+                    If (typMicrLine.blnAmountValid) Then
                         ' Drops the delimiters and reads the rest as cents, so "$0000012345$"
                         ' becomes 12345, then 123.45.
                         strTrackedValue = strTrackedValue.Trim(SYMBOL_AMOUNT)
 
-                        If (Decimal.TryParse(strTrackedValue, aftReturn.decAmountValue)) Then
-                            aftReturn.decAmountValue /= 100
-                            aftReturn.blnAmountValid = True
+                        If (Decimal.TryParse(strTrackedValue, typMicrLine.decAmountValue)) Then
+                            typMicrLine.decAmountValue /= 100
+                            typMicrLine.blnAmountValid = True
                         Else
-                            aftReturn.blnAmountValid = False
+                            typMicrLine.blnAmountValid = False
                         End If
                     End If
                 End If
@@ -615,17 +615,17 @@ Public Class ProblemChequeEditor
                     strTrackedValue = strBuffer.Substring(intLocalCursorIdx, intLocalEndIdx - intLocalCursorIdx + 1).Trim
                     strBuffer = strBuffer.Substring(0, intLocalCursorIdx)
 
-                    aftReturn.blnTranValid = strTrackedValue.Length > 0
+                    typMicrLine.blnTranValid = strTrackedValue.Length > 0
 
                     For L = 0 To strTrackedValue.Length - 1
                         If (Not Char.IsNumber(strTrackedValue.Chars(L))) Then
-                            aftReturn.blnTranValid = False
+                            typMicrLine.blnTranValid = False
                             Exit For
                         End If
                     Next
 
-                    If (aftReturn.blnTranValid) Then
-                        aftReturn.strTranValue = strTrackedValue.Replace(" ", String.Empty)
+                    If (typMicrLine.blnTranValid) Then
+                        typMicrLine.strTranValue = strTrackedValue.Replace(" ", String.Empty)
                     End If
                 End If
             End If
@@ -651,17 +651,17 @@ Public Class ProblemChequeEditor
                     strTrackedValue = strBuffer.Substring(intLocalCursorIdx, intLocalEndIdx - intLocalCursorIdx + 1).Trim
                     strBuffer = strBuffer.Substring(0, intLocalCursorIdx)
 
-                    aftReturn.blnAccountValid = strTrackedValue.Length > 0
+                    typMicrLine.blnAccountValid = strTrackedValue.Length > 0
 
                     For L = 0 To strTrackedValue.Length - 1
                         If (Not (Char.IsNumber(strTrackedValue.Chars(L)) Or (strTrackedValue.Chars(L) = SYMBOL_DASH) Or (strTrackedValue.Chars(L) = SYMBOL_DOMESTIC) Or (strTrackedValue.Chars(L) = " "))) Then
-                            aftReturn.blnAccountValid = False
+                            typMicrLine.blnAccountValid = False
                             Exit For
                         End If
                     Next
 
-                    If (aftReturn.blnAccountValid) Then
-                        aftReturn.strAccountValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty)
+                    If (typMicrLine.blnAccountValid) Then
+                        typMicrLine.strAccountValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty)
                     End If
                 End If
             End If
@@ -687,17 +687,17 @@ Public Class ProblemChequeEditor
                     strTrackedValue = strBuffer.Substring(intLocalCursorIdx, intLocalEndIdx - intLocalCursorIdx + 1).Trim
                     strBuffer = strBuffer.Substring(0, intLocalCursorIdx)
 
-                    aftReturn.blnBsbValid = strTrackedValue.Length > 0
+                    typMicrLine.blnBsbValid = strTrackedValue.Length > 0
 
                     For L = 0 To strTrackedValue.Length - 1
                         If (Not (Char.IsNumber(strTrackedValue.Chars(L)) Or (strTrackedValue.Chars(L) = SYMBOL_DASH) Or (strTrackedValue.Chars(L) = SYMBOL_DOMESTIC) Or (strTrackedValue.Chars(L) = SYMBOL_BSB) Or (strTrackedValue.Chars(L) = " "))) Then
-                            aftReturn.blnBsbValid = False
+                            typMicrLine.blnBsbValid = False
                             Exit For
                         End If
                     Next
 
-                    If (aftReturn.blnBsbValid) Then
-                        aftReturn.strBsbValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty).Replace(SYMBOL_BSB, String.Empty)
+                    If (typMicrLine.blnBsbValid) Then
+                        typMicrLine.strBsbValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty).Replace(SYMBOL_BSB, String.Empty)
                     End If
                 End If
             End If
@@ -727,20 +727,20 @@ Public Class ProblemChequeEditor
                         strTrackedValue = strTrackedValue.Trim
                         strBuffer = strBuffer.Substring(0, intLocalCursorIdx)
 
-                        aftReturn.blnAuxDomesticValid = strTrackedValue.Length > 0
+                        typMicrLine.blnAuxDomesticValid = strTrackedValue.Length > 0
 
                         For L = 0 To strTrackedValue.Length - 1
                             If (Not ((strTrackedValue.Chars(L) = SYMBOL_DOMESTIC) Or Char.IsNumber(strTrackedValue.Chars(L)) Or (strTrackedValue.Chars(L) = SYMBOL_DASH) Or (strTrackedValue.Chars(L) = " "))) Then
-                                aftReturn.blnAuxDomesticValid = False
+                                typMicrLine.blnAuxDomesticValid = False
                                 Exit For
                             End If
                         Next
 
-                        If (aftReturn.blnAuxDomesticValid) Then
-                            aftReturn.strAuxDomesticValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty)
+                        If (typMicrLine.blnAuxDomesticValid) Then
+                            typMicrLine.strAuxDomesticValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty)
                         End If
                     Else
-                        aftReturn.blnAuxDomesticValid = False
+                        typMicrLine.blnAuxDomesticValid = False
                     End If
                 End If
             End If
@@ -751,21 +751,21 @@ Public Class ProblemChequeEditor
             ' Whatever no earlier stage claimed ends here; spaces inside it are allowed and
             ' removed.
             strTrackedValue = strBuffer.Trim
-            aftReturn.blnExtraAuxDomesticValid = strTrackedValue.Length > 0
+            typMicrLine.blnExtraAuxDomesticValid = strTrackedValue.Length > 0
 
             For L = 0 To strTrackedValue.Length - 1
                 If (Not (Char.IsNumber(strTrackedValue.Chars(L)) Or (strTrackedValue.Chars(L) = SYMBOL_DASH) Or (strTrackedValue.Chars(L) = SYMBOL_DOMESTIC) Or (strTrackedValue.Chars(L) = " "))) Then
-                    aftReturn.blnExtraAuxDomesticValid = False
+                    typMicrLine.blnExtraAuxDomesticValid = False
                     Exit For
                 End If
             Next
 
-            If (aftReturn.blnExtraAuxDomesticValid) Then
-                aftReturn.strExtraAuxDomesticValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty)
+            If (typMicrLine.blnExtraAuxDomesticValid) Then
+                typMicrLine.strExtraAuxDomesticValue = strTrackedValue.Replace(" ", String.Empty).Replace(SYMBOL_DOMESTIC, String.Empty)
             End If
         End If
 
-        Return aftReturn
+        Return typMicrLine
     End Function
 
     ''' <summary>

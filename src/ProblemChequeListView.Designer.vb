@@ -47,7 +47,7 @@ Partial Class ProblemChequeListView
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Window
         Me.Controls.Add(Me.sbScroll)
-        Me.Name = "AifListView"
+        Me.Name = "ProblemChequeListView"
         Me.Size = New System.Drawing.Size(701, 411)
         Me.ResumeLayout(False)
 

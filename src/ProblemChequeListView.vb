@@ -18,8 +18,8 @@ Public Class ProblemChequeListView
         ''' <summary>
         ''' Only this assembly or derived types can create these arguments.
         ''' </summary>
-        Protected Friend Sub New(ByVal slviItem As ProblemChequeListViewItem)
-            Me.m_pItem = slviItem
+        Protected Friend Sub New(ByVal pclviItem As ProblemChequeListViewItem)
+            Me.m_pItem = pclviItem
         End Sub
 
 
@@ -34,8 +34,8 @@ Public Class ProblemChequeListView
     Public Class ProblemChequeListViewItemUpdatedEventArgs
         Inherits EventArgs
 
-        Protected Friend Sub New(ByVal slviItem As ProblemChequeListViewItem)
-            Me.m_pItem = slviItem
+        Protected Friend Sub New(ByVal pclviItem As ProblemChequeListViewItem)
+            Me.m_pItem = pclviItem
         End Sub
 
 
@@ -60,7 +60,7 @@ Public Class ProblemChequeListView
     '======================
     ' Property storage area
     '======================
-    Private m_pPropPadding As New Padding(5)
+    Private m_padItemPadding As New Padding(5)
     Private m_sImageSize As New Size(90, 45)
     Private m_intImageGap As Integer = 6
 
@@ -208,10 +208,10 @@ Public Class ProblemChequeListView
     <DefaultValue(GetType(Padding), "5, 5, 5, 5")> _
     Public Property ItemPadding() As Padding
         Get
-            Return m_pPropPadding
+            Return m_padItemPadding
         End Get
         Set(ByVal value As Padding)
-            m_pPropPadding = value
+            m_padItemPadding = value
             Me.UpdateScrollRegion()
             Me.Invalidate()
         End Set
@@ -393,7 +393,7 @@ Public Class ProblemChequeListView
         ' Every row has this height. With the default padding of 5 and image height 45 it is 5 + 5
         ' + 45 + 6 = 61 pixels. ContentHeight, hit-testing and the visible-index functions must
         ' all use the same formula.
-        intHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        intHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + 6
 
         Return New Rectangle(0, intIndex * intHeight, intWidth, intHeight)
     End Function
@@ -403,11 +403,11 @@ Public Class ProblemChequeListView
         Dim intHeight As Integer
 
         intWidth = Me.ClientSize.Width - sbScroll.Width
-        intHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        intHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + 6
 
         ' Inset by the padding and shifted by the scroll offset into client coordinates. For
         ' example, index 2 with scroll 50 gives a top of 2 * 61 + 5 - 50 = 77.
-        Return New Rectangle(m_pPropPadding.Left, (intIndex * intHeight) + m_pPropPadding.Top - sbScroll.Value, intWidth - m_pPropPadding.Left - m_pPropPadding.Right, intHeight - m_pPropPadding.Top - m_pPropPadding.Bottom)
+        Return New Rectangle(m_padItemPadding.Left, (intIndex * intHeight) + m_padItemPadding.Top - sbScroll.Value, intWidth - m_padItemPadding.Left - m_padItemPadding.Right, intHeight - m_padItemPadding.Top - m_padItemPadding.Bottom)
     End Function
 
     Private Function ContentHeight() As Integer
@@ -416,7 +416,7 @@ Public Class ProblemChequeListView
         If (m_pclvicItems.Count = 0) Then
             ContentHeight = 0
         Else
-            intItemHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+            intItemHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + 6
             ' Equals Count * row height, for example 10 items * 61 = 610.
             ContentHeight = ((m_pclvicItems.Count - 1) * intItemHeight) + intItemHeight
         End If
@@ -426,7 +426,7 @@ Public Class ProblemChequeListView
         Dim intYItem As Integer
         Dim intItemHeight As Integer
 
-        intItemHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        intItemHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + 6
 
         ' Converts a client Y into an item index. With 61-pixel rows, y = 130 and scroll 0 gives
         ' Int(130 / 61) = 2. Returns Nothing below the last item.
@@ -441,7 +441,7 @@ Public Class ProblemChequeListView
 
     Private Function GetFirstVisibleIndex() As Integer
         Dim intItemHeight As Integer
-        intItemHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        intItemHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + 6
 
         GetFirstVisibleIndex = CInt(Microsoft.VisualBasic.Int(sbScroll.Value / intItemHeight))
         ' Clamped to Count rather than Count - 1. With no items, first is 0 and last is -1, so the
@@ -451,7 +451,7 @@ Public Class ProblemChequeListView
 
     Private Function GetLastVisibleIndex() As Integer
         Dim intItemHeight As Integer
-        intItemHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + 6
+        intItemHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + 6
 
         GetLastVisibleIndex = CInt(Microsoft.VisualBasic.Int((sbScroll.Value + Me.ClientRectangle.Height) / intItemHeight))
         ' May be one past the last fully visible row, because a partly shown row at the bottom
@@ -470,7 +470,7 @@ Public Class ProblemChequeListView
         sbScroll.LargeChange = Math.Max(Me.ClientRectangle.Height, 0)
         ' This step uses the font height, not the fixed 6 in the row height, so one arrow click
         ' need not equal one row.
-        sbScroll.SmallChange = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
+        sbScroll.SmallChange = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
         sbScroll.Maximum = Math.Max(Me.ContentHeight, 0)
         sbScroll.Enabled = (sbScroll.Maximum > 0)
 
@@ -542,7 +542,7 @@ Public Class ProblemChequeListView
         MyBase.OnKeyDown(e)
 
         If (Not (e.Handled) And (m_pclvicItems.Count > 0)) Then
-            intItemHeight = m_pPropPadding.Top + m_pPropPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
+            intItemHeight = m_padItemPadding.Top + m_padItemPadding.Bottom + m_sImageSize.Height + Me.Font.Height + 4
 
             ' The list draws one item a row.
             intItemCountHorz = 1

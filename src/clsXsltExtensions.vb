@@ -25,9 +25,9 @@ Public Class clsXsltExtensions
     ' Translator callable function to append a file as an attachment (should be callable with
     ' both file system and embedded resource file name paths)
     Public Function AttachFile(ByVal strFile As String, ByVal strAttachmentName As String) As Object
-        Dim mdaL As Mail.Attachment = New Mail.Attachment(TemplateFiles.Load(strFile), New System.Net.Mime.ContentType("application/octet-stream"))
-        mdaL.ContentDisposition.FileName = strAttachmentName
-        m_mmMessage.Attachments.Add(mdaL)
+        Dim maAttachment As Mail.Attachment = New Mail.Attachment(TemplateFiles.Load(strFile), New System.Net.Mime.ContentType("application/octet-stream"))
+        maAttachment.ContentDisposition.FileName = strAttachmentName
+        m_mmMessage.Attachments.Add(maAttachment)
         Return String.Empty
     End Function
 
@@ -81,11 +81,11 @@ Public Class clsXsltExtensions
 
         strLink = System.Guid.NewGuid().ToString
 
-        Dim mdaR As Mail.Attachment = New Mail.Attachment(TemplateFiles.Load(strFile), New System.Net.Mime.ContentType(strType))
-        mdaR.ContentId = strLink
-        mdaR.ContentDisposition.Inline = True
-        mdaR.ContentDisposition.DispositionType = "inline"
-        m_mmMessage.Attachments.Add(mdaR)
+        Dim maAttachment As Mail.Attachment = New Mail.Attachment(TemplateFiles.Load(strFile), New System.Net.Mime.ContentType(strType))
+        maAttachment.ContentId = strLink
+        maAttachment.ContentDisposition.Inline = True
+        maAttachment.ContentDisposition.DispositionType = "inline"
+        m_mmMessage.Attachments.Add(maAttachment)
 
         Dim strReturn As String = String.Format("<img src=""cid:{0}""", strLink)
 

@@ -27,8 +27,8 @@ Partial Class frmBadFiles
         Me.lvBadFiles = New System.Windows.Forms.ListView()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.butAbort = New System.Windows.Forms.Button()
+        Me.butContinue = New System.Windows.Forms.Button()
         Me.cmsContext = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.mnuShowInExplorer = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmsContext.SuspendLayout()
@@ -70,27 +70,27 @@ Partial Class frmBadFiles
         Me.ColumnHeader2.Text = "Failure Reason"
         Me.ColumnHeader2.Width = 476
         '
-        'Button1
+        'butAbort
         '
-        Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Button1.Location = New System.Drawing.Point(394, 408)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 2
-        Me.Button1.Text = "&Abort"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.butAbort.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.butAbort.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.butAbort.Location = New System.Drawing.Point(394, 408)
+        Me.butAbort.Name = "butAbort"
+        Me.butAbort.Size = New System.Drawing.Size(75, 23)
+        Me.butAbort.TabIndex = 2
+        Me.butAbort.Text = "&Abort"
+        Me.butAbort.UseVisualStyleBackColor = True
         '
-        'Button2
+        'butContinue
         '
-        Me.Button2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button2.DialogResult = System.Windows.Forms.DialogResult.OK
-        Me.Button2.Location = New System.Drawing.Point(475, 408)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(132, 23)
-        Me.Button2.TabIndex = 3
-        Me.Button2.Text = "&Ignore and Continue"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.butContinue.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.butContinue.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.butContinue.Location = New System.Drawing.Point(475, 408)
+        Me.butContinue.Name = "butContinue"
+        Me.butContinue.Size = New System.Drawing.Size(132, 23)
+        Me.butContinue.TabIndex = 3
+        Me.butContinue.Text = "&Ignore and Continue"
+        Me.butContinue.UseVisualStyleBackColor = True
         '
         'cmsContext
         '
@@ -109,8 +109,8 @@ Partial Class frmBadFiles
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(619, 443)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.butContinue)
+        Me.Controls.Add(Me.butAbort)
         Me.Controls.Add(Me.lvBadFiles)
         Me.Controls.Add(Me.Label1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
@@ -130,8 +130,8 @@ Partial Class frmBadFiles
     Friend WithEvents lvBadFiles As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents butAbort As System.Windows.Forms.Button
+    Friend WithEvents butContinue As System.Windows.Forms.Button
     Friend WithEvents cmsContext As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents mnuShowInExplorer As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -1,6 +1,6 @@
 Public Class frmDeviceList
 
-    Private Sub frmLicensing_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmDeviceList_Load(sender As Object, e As EventArgs) Handles Me.Load
         UpdateDeviceList()
     End Sub
 

@@ -366,10 +366,10 @@ Public Class frmHandleProblemCheques
 
     ' Iterate through entries and if state is undecided,
     ' disable the button.
-    For Each litEntryItem As ProblemChequeListViewItem In Me.pclvCheques.Items
+    For Each pclviEntryItem As ProblemChequeListViewItem In Me.pclvCheques.Items
       ' This scans the listview items rather than m_lstEntries. The two only match while the items
       ' are built from the list by the setter.
-      If (litEntryItem.Entry.Resolution = ProblemChequeResolution.Undecided) Then
+      If (pclviEntryItem.Entry.Resolution = ProblemChequeResolution.Undecided) Then
         isEnabled = False
         Exit For
       End If

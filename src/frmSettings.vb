@@ -73,7 +73,7 @@ Public Class frmSettings
     ''' Shared handler for the required text boxes. The OK button state is only refreshed when focus
     ''' leaves one of these boxes, not on each keystroke.
     ''' </summary>
-    Private Sub txtProcessedFolder_Validating(sender As Object, e As CancelEventArgs) Handles txtPickUpFolder.Validating, txtOutputFolder.Validating, txtAppointerMnemonic.Validating, txtBsbCollectingFI.Validating, txtAppointerName.Validating, txtAppointerBranchID.Validating, txtAppointerBranchName.Validating, txtProcessedFolder.Validating, txtCreditBSB.Validating, txtCreditAuthorizedBy.Validating, txtCreditFrom.Validating, txtCreditAccount.Validating, txtCreditSaveFolder.Validating
+    Private Sub Inputs_Validating(sender As Object, e As CancelEventArgs) Handles txtPickUpFolder.Validating, txtOutputFolder.Validating, txtAppointerMnemonic.Validating, txtBsbCollectingFI.Validating, txtAppointerName.Validating, txtAppointerBranchID.Validating, txtAppointerBranchName.Validating, txtProcessedFolder.Validating, txtCreditBSB.Validating, txtCreditAuthorizedBy.Validating, txtCreditFrom.Validating, txtCreditAccount.Validating, txtCreditSaveFolder.Validating
         Me.butOk.Enabled = Me.ValidateInput
     End Sub
 
