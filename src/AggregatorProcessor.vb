@@ -192,7 +192,6 @@ Public Class AggregatorProcessor
         Dim strFile As String
         Dim aeEntry As AifEntry
         Dim strAifString As String
-        Dim strBadFiles As List(Of String)
         ' Keyed by device serial (the text before the first dot of CustRecordID). It holds each
         ' accepted entry with its file name, so a device's files can later be dropped from
         ' lstFiles.
@@ -219,7 +218,6 @@ Public Class AggregatorProcessor
         ' Taken once before the loop, because lstFiles shrinks as bad files are removed.
         iterTotal = lstFiles.Count
 
-        strBadFiles = New List(Of String)
         ' Every failure branch below removes strFile from lstFiles instead of advancing iterIndex,
         ' so the next file slides into the same index. A branch that neither removes the file nor
         ' increments iterIndex would loop forever on that file.

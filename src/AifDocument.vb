@@ -139,19 +139,15 @@ Public Class AifDocument
         Dim xeDocument As New XElement("Document")
         xeDocument.Add(CreateHeader(dtNow))
 
-        Dim xeItem As XElement
-
         For Each item As AifEntry In m_lstItems
             If item.DocumentType = AifEntry.DocumentTypeEnum.Debit Then
-                xeItem = item.Save()
-                xeDocument.Add(xeItem)
+                xeDocument.Add(item.Save())
             End If
         Next
 
         For Each item As AifEntry In m_lstItems
             If item.DocumentType = AifEntry.DocumentTypeEnum.Credit Then
-                xeItem = item.Save()
-                xeDocument.Add(xeItem)
+                xeDocument.Add(item.Save())
             End If
         Next
 
@@ -178,8 +174,6 @@ Public Class AifDocument
     End Function
 
     Private Function CreateTrailer() As XElement
-        Dim dtNow As DateTime = DateTime.Now
-
         ' Recounted here so the trailer matches the items just written, even if amounts changed
         ' after they were added.
         UpdateTotals()

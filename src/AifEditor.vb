@@ -290,14 +290,14 @@ Public Class AifEditor
 
         ' Extra Auxilliary Domestic
         If String.IsNullOrWhiteSpace(txtExAuxDom.Text) = False Then
-            sbMicrLine.Append((New String(SYMBOL_DOMESTIC, 1) & txtExAuxDom.Text).PadLeft(14))
+            sbMicrLine.Append((SYMBOL_DOMESTIC & txtExAuxDom.Text).PadLeft(14))
         Else
             sbMicrLine.Append(Space(14))
         End If
 
         ' Auxilliary Domestic
         If String.IsNullOrWhiteSpace(txtAuxDom.Text) = False Then
-            sbMicrLine.Append((New String(SYMBOL_DOMESTIC, 1) & txtAuxDom.Text).PadLeft(7))
+            sbMicrLine.Append((SYMBOL_DOMESTIC & txtAuxDom.Text).PadLeft(7))
         Else
             sbMicrLine.Append(Space(7))
         End If
@@ -305,15 +305,15 @@ Public Class AifEditor
         ' BSB
         Dim strBsb As String = txtBsb.Text.Replace("-", "").Replace(" ", "")
         If strBsb.Length > 3 Then
-            sbMicrLine.Append(String.Concat(New String(SYMBOL_DOMESTIC, 1) & strBsb.Substring(0, 3), New String(SYMBOL_DASH, 1), strBsb.Substring(3), New String(SYMBOL_BSB, 1)).PadLeft(10))
+            sbMicrLine.Append((SYMBOL_DOMESTIC & strBsb.Substring(0, 3) & SYMBOL_DASH & strBsb.Substring(3) & SYMBOL_BSB).PadLeft(10))
         Else
-            sbMicrLine.Append(String.Concat(New String(SYMBOL_DOMESTIC, 1) & strBsb, New String(SYMBOL_BSB, 1)).PadLeft(10))
+            sbMicrLine.Append((SYMBOL_DOMESTIC & strBsb & SYMBOL_BSB).PadLeft(10))
         End If
 
         sbMicrLine.Append(Space(1))
 
         ' Account.
-        sbMicrLine.Append((txtAccount.Text & New String(SYMBOL_DOMESTIC, 1)).PadLeft(10))
+        sbMicrLine.Append((txtAccount.Text & SYMBOL_DOMESTIC).PadLeft(10))
 
         sbMicrLine.Append(Space(1))
 
@@ -338,7 +338,7 @@ Public Class AifEditor
         intStart = -1
         intEnd = strTrimmedMicrLine.Length - 1
         If intEnd >= 0 Then
-            If strTrimmedMicrLine(intEnd) = SYMBOL_AMOUNT OrElse CStr(strTrimmedMicrLine(intEnd)) = " " Then
+            If strTrimmedMicrLine(intEnd) = SYMBOL_AMOUNT OrElse strTrimmedMicrLine(intEnd) = " "c Then
                 For intIndex = intEnd - 1 To 0 Step -1
                     If strTrimmedMicrLine(intIndex) = SYMBOL_AMOUNT Or Not Char.IsNumber(strTrimmedMicrLine(intIndex)) And Not strTrimmedMicrLine(intIndex) = SYMBOL_ERROR And Not strTrimmedMicrLine(intIndex) = " "c Then
                         If strTrimmedMicrLine(intIndex) = SYMBOL_AMOUNT Then
@@ -382,7 +382,7 @@ Public Class AifEditor
         intStart = -1
         intEnd = strTrimmedMicrLine.Length - 1
         If intEnd >= 0 Then
-            If Char.IsNumber(strTrimmedMicrLine(intEnd)) OrElse CStr(strTrimmedMicrLine(intEnd)) = " " Then
+            If Char.IsNumber(strTrimmedMicrLine(intEnd)) OrElse strTrimmedMicrLine(intEnd) = " "c Then
                 For intIndex = intEnd To 0 Step -1
                     If Char.IsNumber(strTrimmedMicrLine(intIndex)) = False AndAlso strTrimmedMicrLine(intIndex) <> " "c Then
                         intStart = intIndex + 1
@@ -415,7 +415,7 @@ Public Class AifEditor
         intStart = -1
         intEnd = strTrimmedMicrLine.Length - 1
         If intEnd >= 0 Then
-            If strTrimmedMicrLine(intEnd) = SYMBOL_DOMESTIC OrElse CStr(strTrimmedMicrLine(intEnd)) = " " Then
+            If strTrimmedMicrLine(intEnd) = SYMBOL_DOMESTIC OrElse strTrimmedMicrLine(intEnd) = " "c Then
                 For intIndex = intEnd - 1 To 0 Step -1
                     If Char.IsNumber(strTrimmedMicrLine(intIndex)) = False AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_DASH AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_ERROR AndAlso strTrimmedMicrLine(intIndex) <> " "c Then
                         intStart = intIndex + 1
@@ -448,7 +448,7 @@ Public Class AifEditor
         intStart = -1
         intEnd = strTrimmedMicrLine.Length - 1
         If intEnd >= 0 Then
-            If strTrimmedMicrLine(intEnd) = SYMBOL_BSB OrElse CStr(strTrimmedMicrLine(intEnd)) = " " Then
+            If strTrimmedMicrLine(intEnd) = SYMBOL_BSB OrElse strTrimmedMicrLine(intEnd) = " "c Then
                 For intIndex = intEnd - 1 To 0 Step -1
                     If strTrimmedMicrLine(intIndex) = SYMBOL_DOMESTIC OrElse Char.IsNumber(strTrimmedMicrLine(intIndex)) = False AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_DASH AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_ERROR AndAlso strTrimmedMicrLine(intIndex) <> " "c Then
                         intStart = intIndex
@@ -481,7 +481,7 @@ Public Class AifEditor
         intStart = -1
         intEnd = strTrimmedMicrLine.Length - 1
         If intEnd >= 0 Then
-            If Char.IsNumber(strTrimmedMicrLine(intEnd)) OrElse CStr(strTrimmedMicrLine(intEnd)) = " " Then
+            If Char.IsNumber(strTrimmedMicrLine(intEnd)) OrElse strTrimmedMicrLine(intEnd) = " "c Then
                 For intIndex = intEnd - 1 To 0 Step -1
                     If strTrimmedMicrLine(intIndex) = SYMBOL_DOMESTIC OrElse Char.IsNumber(strTrimmedMicrLine(intIndex)) = False AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_DASH AndAlso strTrimmedMicrLine(intIndex) <> SYMBOL_ERROR AndAlso strTrimmedMicrLine(intIndex) <> " "c Then
                         intStart = intIndex

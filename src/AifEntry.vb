@@ -372,8 +372,7 @@ Public Class AifEntry
         End Using
 
         ' Base64 of the 64-byte HMAC, 88 characters.
-        Dim strReturn As String = Convert.ToBase64String(abytHmacResult)
-        Return strReturn
+        Return Convert.ToBase64String(abytHmacResult)
     End Function
 
     Public Sub SaveIntermediate(ByVal strFilePath As String)

@@ -510,11 +510,8 @@ Public Class CreditNote
         Dim bodyBitmapY As Single = rBounds.Y + (rBounds.Height - bBodyBitmap.Height * bodyBitmapScale) / 2
         Dim rImageCanvas As RectangleF = New RectangleF(bodyBitmapX, bodyBitmapY, bBodyBitmap.Width * bodyBitmapScale, bBodyBitmap.Height * bodyBitmapScale) 'The rectangle now spans the proportional width and height
 
-        'Create the required objects to draw the content on the image.
-        Using bBrush As New SolidBrush(Color.Black)
-            'Draw using original sizes and paddings.
-            gCanvas.DrawImage(bBodyBitmap, rImageCanvas)
-        End Using
+        'Draw using original sizes and paddings.
+        gCanvas.DrawImage(bBodyBitmap, rImageCanvas)
     End Sub
 #End Region
 
@@ -584,7 +581,7 @@ Public Class CreditNote
             sbCompositeMicrLine.Append(Space(14)) '14 Spaces
         End If
         If AuxDom IsNot Nothing AndAlso AuxDom.Length > 0 Then
-            sbCompositeMicrLine.Append(("U" & AuxDom.ToString).PadLeft(7))
+            sbCompositeMicrLine.Append(("U" & AuxDom).PadLeft(7))
         Else
             sbCompositeMicrLine.Append(Space(7))
         End If
@@ -597,7 +594,7 @@ Public Class CreditNote
         sbCompositeMicrLine.Append((Account.ToString & "U").PadLeft(10))
         sbCompositeMicrLine.Append(Space(1))
         If TranCode IsNot Nothing AndAlso TranCode.Length > 0 Then
-            sbCompositeMicrLine.Append(TranCode.ToString.PadRight(3))
+            sbCompositeMicrLine.Append(TranCode.PadRight(3))
         Else
             sbCompositeMicrLine.Append(Space(3))
         End If

@@ -547,7 +547,7 @@ Public Class ProblemChequeListView
             ' The list draws one item a row.
             intItemCountHorz = 1
             ' Never less than 1, so Page keys always move by at least one item.
-            intItemCountVert = CInt(Math.Max(Microsoft.VisualBasic.Int(CDbl(Me.ClientRectangle.Height) / intItemHeight), 1.0!))
+            intItemCountVert = CInt(Math.Max(Microsoft.VisualBasic.Int(Me.ClientRectangle.Height / intItemHeight), 1.0!))
 
             If (m_pclviSelected Is Nothing) Then
                 With e

@@ -80,7 +80,7 @@ Public Class TemplateFiles
 
             ' read contents into stream
             Using fsLoad As New FileStream(strFullPath, FileMode.Open, FileAccess.Read)
-                fsLoad.CopyTo(CType(msLoad, Stream))
+                fsLoad.CopyTo(msLoad)
                 fsLoad.Close()
             End Using
 
@@ -107,7 +107,7 @@ Public Class TemplateFiles
 
             ' read contents into stream
             Using fsLoad As New FileStream(strFullPath, FileMode.Open, FileAccess.Read)
-                fsLoad.CopyTo(CType(msLoad, Stream))
+                fsLoad.CopyTo(msLoad)
                 fsLoad.Close()
             End Using
 

@@ -114,7 +114,7 @@ Public Class frmMain
     ''' Handle new devices query from <see cref="m_apProcessor"/>
     ''' </summary>
     Private Sub m_apProcessor_NewDevicesQuery(sender As Object, e As NewDevicesQueryEventArgs) Handles m_apProcessor.NewDevicesQuery
-        Dim lstSerials As New List(Of String)
+        Dim lstSerials As List(Of String)
 
         ' Invoke returns Object. A list means the operator approved, and Nothing means the form
         ' was cancelled. The incoming serials are passed as the delegate argument rather than
@@ -220,7 +220,7 @@ Public Class frmMain
     ''' <param name="sender">Sender of routed event</param>
     ''' <param name="e">Arguments</param>
     Private Async Sub butGenerateIntermediate_Click(sender As Object, e As EventArgs) Handles butGenerateIntermediate.Click
-        Dim gaifGenerateResult As New GenerateAifResult
+        Dim gaifGenerateResult As GenerateAifResult
         Log.LogInfo("Beginning intermediate AIF generation.", "butGenerateIntermediate_Click")
 
         ' Disabling the menu and the whole button layout keeps a second generation, or a settings
@@ -300,7 +300,7 @@ Public Class frmMain
     ''' <param name="sender">Sender of routed event</param>
     ''' <param name="e">Arguments</param>
     Private Async Sub butGenerateFinal_Click(sender As Object, e As EventArgs) Handles butGenerateFinal.Click
-        Dim gaifGenerateResult As New GenerateAifResult
+        Dim gaifGenerateResult As GenerateAifResult
         Log.LogInfo("Beginning final AIF generation.", "butGenerateFinal_Click")
 
         msMenu.Enabled = False
