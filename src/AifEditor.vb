@@ -154,7 +154,7 @@ Public Class AifEditor
     Private Sub cmbDocumentType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDocumentType.SelectedIndexChanged
         If m_blnIgnoreChanges = False Then
             m_blnIgnoreChanges = True
-            m_aeEntry.DocumentType = IIf(cmbDocumentType.SelectedIndex = 0, DocumentTypeEnum.Debit, DocumentTypeEnum.Credit)
+            m_aeEntry.DocumentType = IIf(cmbDocumentType.SelectedIndex = 0, AifEntry.DocumentTypeEnum.Debit, AifEntry.DocumentTypeEnum.Credit)
             m_blnIgnoreChanges = False
 
             UpdateErrorState()

@@ -254,7 +254,7 @@ Public Class ProblemChequeEditor
 
             ' Index 0 means Debit; any other index, including -1, means Credit. This path does not
             ' call Check.
-            m_pcProblemCheque.Cheque.DocumentType = IIf(cmbDocumentType.SelectedIndex = 0, DocumentTypeEnum.Debit, DocumentTypeEnum.Credit)
+            m_pcProblemCheque.Cheque.DocumentType = IIf(cmbDocumentType.SelectedIndex = 0, AifEntry.DocumentTypeEnum.Debit, AifEntry.DocumentTypeEnum.Credit)
 
             m_blnIgnoreChanges = False
 

@@ -187,7 +187,7 @@ Public Class frmSettings
         Me.txtCreditSaveFolder.Text = Settings.CreditSaveFolder
 
         Me.txtSmtpHost.Text = Settings.SMTPHost
-        ' The stored port must lie within the control's range of 1 to 32768.
+        ' The stored port must lie within the control's range of 1 to 65535.
         Me.nudSmtpPort.Value = Settings.SMTPPort
         Me.cmbSmtpMethod.SelectedValue = Settings.SMTPMethod
         Me.txtSmtpUser.Text = Settings.SMTPUser

@@ -1,9 +1,4 @@
 Public Module modGeneral
-    Public Enum DocumentTypeEnum
-        Debit
-        Credit
-    End Enum
-
     ''' <summary>
     ''' Only spaces, hyphens and slashes are removed, e.g. "AB-12 /3" becomes "AB123".
     ''' </summary>
