@@ -65,7 +65,7 @@ Public Class ProblemChequeListView
     Private m_intImageGap As Integer = 6
 
     '==============================================
-    ' The AifListViewItem Collection and Items area
+    ' The ProblemChequeListViewItem Collection and Items area
     '==============================================
     Private WithEvents m_pclvicItems As New ProblemChequeListViewItemCollection(Me)
     Private m_pclviSelected As ProblemChequeListViewItem

@@ -19,7 +19,7 @@ Public Class frmChequeViewer
   End Property
 
 
-  Private Sub lbCheques_SelectedIndexChanged(ByVal sender As Object, ByVal e As AifListView.AifListViewItemSelectedEventArgs) Handles alvCheques.ItemSelected
+  Private Sub alvCheques_ItemSelected(ByVal sender As Object, ByVal e As AifListView.AifListViewItemSelectedEventArgs) Handles alvCheques.ItemSelected
     Dim ent As AifEntry = e.Item.Entry
     Dim imgToDispose As Image
 

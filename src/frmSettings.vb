@@ -65,7 +65,7 @@ Public Class frmSettings
     ''' The state capital combo and the credit checkbox have no Validating step here, so they
     ''' revalidate on every change.
     ''' </summary>
-    Private Sub Inputs_TextChanged(sender As Object, e As EventArgs) Handles cmbStateCapital.SelectedIndexChanged, cbCreditEnable.CheckedChanged
+    Private Sub Inputs_Changed(sender As Object, e As EventArgs) Handles cmbStateCapital.SelectedIndexChanged, cbCreditEnable.CheckedChanged
         Me.butOk.Enabled = Me.ValidateInput
     End Sub
 
